@@ -1,0 +1,49 @@
+Partial Class Frm_Principale
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents ChkTipoDoc5 As CheckBox
+    Friend WithEvents ChkTipoDoc4 As CheckBox
+    Friend WithEvents ChkTipoDoc3 As CheckBox
+    Friend WithEvents ChkTipoDoc2 As CheckBox
+    Friend WithEvents ChkTipoDoc1 As CheckBox
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents ChkEsito1 As CheckBox
+    Friend WithEvents ChkEsito4 As CheckBox
+    Friend WithEvents ChkEsito2 As CheckBox
+    Friend WithEvents ChkEsito7 As CheckBox
+    Friend WithEvents ChkEsito3 As CheckBox
+    Friend WithEvents ChkEsito6 As CheckBox
+    Friend WithEvents ChkEsito5 As CheckBox
+    Friend WithEvents CmdOK1 As Button
+    Friend WithEvents CmdAnnulla1 As Button
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents RbtPeriodo3 As RadioButton
+    Friend WithEvents RbtPeriodo1 As RadioButton
+    Friend WithEvents RbtPeriodo2 As RadioButton
+    Friend WithEvents DtpDa1 As DateTimePicker
+    Friend WithEvents DtpA1 As DateTimePicker
+    Friend WithEvents Label43 As Label
+    Friend WithEvents CmdReset1 As Button
+    Friend WithEvents CmdFiltri As Button
+    Friend WithEvents Label45 As Label
+    Friend WithEvents Label44 As Label
+    Friend WithEvents PanelFiltri2 As Panel
+    Friend WithEvents Label46 As Label
+    Friend WithEvents GroupBox6 As GroupBox
+    Friend WithEvents RbtPeriodo6 As RadioButton
+    Friend WithEvents DtpDa2 As DateTimePicker
+    Friend WithEvents DtpA2 As DateTimePicker
+    Friend WithEvents RbtPeriodo4 As RadioButton
+    Friend WithEvents RbtPeriodo5 As RadioButton
+    Friend WithEvents Label48 As Label
+    Friend WithEvents Label47 As Label
+    Friend WithEvents GroupBox5 As GroupBox
+    Friend WithEvents CmdReset2 As Button
+    Friend WithEvents CmdOK2 As Button
+    Friend WithEvents CmdAnnulla2 As Button
+    Friend WithEvents LsvFornitori As ListView
+    Friend WithEvents RagioneSocialeFornitori As ColumnHeader
+    Friend WithEvents CodiceFornitori As ColumnHeader
+    Friend WithEvents TxtFornitori As TextBox
+End Class

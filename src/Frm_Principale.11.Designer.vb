@@ -1,0 +1,60 @@
+Partial Class Frm_Principale
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents CmdCancellaFiltri As Button
+    Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
+    Friend WithEvents StatusLabelVersione As ToolStripStatusLabel
+    Friend WithEvents StatusLabelDatabase As ToolStripStatusLabel
+    Friend WithEvents TabLogs As TabPage
+    Friend WithEvents LsvLOGS As ListView
+    Friend WithEvents Label2 As Label
+    Friend WithEvents TxtDettagliLog As TextBox
+    Friend WithEvents ImageList As System.Windows.Forms.ImageList
+    Friend WithEvents PanelINFO As Panel
+    Friend WithEvents TabInformazioni As TabControl
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents TabPage2 As TabPage
+    Friend WithEvents PanelLegenda2 As Panel
+    Friend WithEvents PictureBox2 As PictureBox
+    Friend WithEvents PictureBox1 As PictureBox
+    Friend WithEvents PictureBox3 As PictureBox
+    Friend WithEvents Label36 As Label
+    Friend WithEvents Label39 As Label
+    Friend WithEvents CmdLegenda As Button
+    Friend WithEvents PanelLegenda1 As Panel
+    Friend WithEvents PictureBox4 As PictureBox
+    Friend WithEvents PictureBox5 As PictureBox
+    Friend WithEvents Label41 As Label
+    Friend WithEvents PictureBox6 As PictureBox
+    Friend WithEvents Label49 As Label
+    Friend WithEvents BkwAutomatismi As System.ComponentModel.BackgroundWorker
+    Friend WithEvents ChkIgnoraEsiti As CheckBox
+    Friend WithEvents Label50 As Label
+    Friend WithEvents PictureBox7 As PictureBox
+    Friend WithEvents PictureBox8 As PictureBox
+    Friend WithEvents Label51 As Label
+    Friend WithEvents GroupBox4 As GroupBox
+    Friend WithEvents TxtClienti As TextBox
+    Friend WithEvents LsvClienti As ListView
+    Friend WithEvents RagioneSocialeClienti As ColumnHeader
+    Friend WithEvents CodiceClienti As ColumnHeader
+    Friend WithEvents ChkProgExit As CheckBox
+    Friend WithEvents SplitContainer1 As SplitContainer
+    Friend WithEvents TxtLOGSpedizione As TextBox
+    Friend WithEvents TlpLog As TableLayoutPanel
+    Friend WithEvents TxtLOGTitolo As TextBox
+    Friend WithEvents TxtSoglia As TextBox
+    Friend WithEvents BkwCaricaGrid As System.ComponentModel.BackgroundWorker
+    Friend WithEvents MenuDoc As ContextMenuStrip
+    Friend WithEvents MenuDocDaGen As ToolStripMenuItem
+    Friend WithEvents MenuDocDaInv As ToolStripMenuItem
+    Friend WithEvents MenuDocOK As ToolStripMenuItem
+    Friend WithEvents TlpSoglia As TableLayoutPanel
+    Friend WithEvents CmdSogliaPiu As Button
+    Friend WithEvents CmdSogliaMeno As Button
+    Friend WithEvents CmdSoglia As Button
+    Friend WithEvents TxtRigheVisualizzate As CustomTextBox
+    Friend WithEvents Label21 As Label
+    Friend WithEvents BkwCaricaTabelle As System.ComponentModel.BackgroundWorker
+
+End Class

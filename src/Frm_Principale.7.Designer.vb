@@ -1,0 +1,49 @@
+Partial Class Frm_Principale
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TxtPathSentXML As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents TxtEmailProva As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents TxtEmailMittente As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents TxtSMTPPort As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents TxtSMTPHost As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents TxtPECPassword As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents TxtPECAccount As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents XmlTreeView As FatEl.XMLTreeView
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents CboAziende As FatEl.Frm_Principale.CustomComboBox
+    Friend WithEvents GroupBox13 As System.Windows.Forms.GroupBox
+    Friend WithEvents TxtNomeVisualizzato As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents TxtEmailDestinatario As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents ChkInviaAMittente As System.Windows.Forms.CheckBox
+    Friend WithEvents RB3 As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox21 As System.Windows.Forms.GroupBox
+    Friend WithEvents TxtSFTPPort As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents TxtSSHKey As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents TxtSFTPPassword As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents TxtSFTPAccount As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents TxtSFTPHost As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents CmdNessuno As System.Windows.Forms.Button
+    Friend WithEvents CmdTutti As System.Windows.Forms.Button
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents RD3 As System.Windows.Forms.RadioButton
+    Friend WithEvents TxtReceivePort As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents TxtReceiveHost As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents CmdEsitoSpedizioni1 As System.Windows.Forms.Button
+    Friend WithEvents CmdInviaXML As System.Windows.Forms.Button
+    Friend WithEvents CmdGeneraXML As System.Windows.Forms.Button
+    Friend WithEvents TabRicezione As System.Windows.Forms.TabPage
+    Friend WithEvents CmdEsci2 As System.Windows.Forms.Button
+    Friend WithEvents PanelGrid As System.Windows.Forms.Panel
+    Friend WithEvents TxtRicercaDati As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,53 @@
+Partial Class Frm_Principale
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents CboProtocollo As FatEl.Frm_Principale.CustomComboBox
+    Friend WithEvents Label26 As Label
+    Friend WithEvents TxtFiltroEstensioni As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents CmdAggiornaSpedizioni As Button
+    Friend WithEvents GroupBox031 As GroupBox
+    Friend WithEvents CmdPathReceivedFiles As Button
+    Friend WithEvents TxtPathReceivedFiles As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents Label4 As Label
+    Friend WithEvents PanelLOG As Panel
+    Friend WithEvents LsvINFO As ListView
+    Friend WithEvents Descrizione As ColumnHeader
+    Friend WithEvents CmdEsitoSpedizioni2 As Button
+    Friend WithEvents LblTitolo As Label
+    Friend WithEvents TimerSegnalazioni As Timer
+    Friend WithEvents PanelFRic As Panel
+    Friend WithEvents CmdEsitoRicezioni2 As Button
+    Friend WithEvents CmdEsitoRicezioni1 As Button
+    Friend WithEvents PanelXML As Panel
+    Friend WithEvents CmdChiudiAnteprima As Button
+    Friend WithEvents TabAnteprima As TabControl
+    Friend WithEvents TabXSL As TabPage
+    Friend WithEvents CmdStampa As Button
+    Friend WithEvents XSLViewer As WebBrowser
+    Friend WithEvents TabXML As TabPage
+    Friend WithEvents XmlViewer As XmlViewer
+    Friend WithEvents Label25 As Label
+    Friend WithEvents TxtFiltroEmail As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents GroupBox04 As GroupBox
+    Friend WithEvents TxtSogliaMesi As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents Label7 As Label
+    Friend WithEvents GroupBox05 As GroupBox
+    Friend WithEvents TxtGiorniLimiteLOGS As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents Label8 As Label
+    Friend WithEvents CmdAggiornaRicezioni As Button
+    Friend WithEvents MenuPosta As ContextMenuStrip
+    Friend WithEvents MenuPosta30giorni As ToolStripMenuItem
+    Friend WithEvents MenuTuttaLaPosta As ToolStripMenuItem
+    Friend WithEvents MenuCopiaDati As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents MenuCopiaCella As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TlpGenerale As TableLayoutPanel
+    Friend WithEvents TlpPEC As TableLayoutPanel
+    Friend WithEvents GroupBox06 As GroupBox
+    Friend WithEvents TxtProgressivo As FatEl.Frm_Principale.CustomTextBox
+    Friend WithEvents Label15 As Label
+    Friend WithEvents TlpAltro As TableLayoutPanel
+    Friend WithEvents TabPDF As TabPage
+    Friend WithEvents Label10 As Label
+    Friend WithEvents ND2 As RadioButton
+End Class
