@@ -63,16 +63,16 @@ Public Class Classe_Email
                     Dim EnumFormat As TextFormat = IIf(MailFormat = MailFormat.Normale, TextFormat.Plain, TextFormat.Html)
                     Dim NewMessage As New MimeMessage()
                     Dim NewTextPart As New TextPart(EnumFormat)
-                    NewMessage.From.Add(New MailboxAddress(EmailFrom))
+                    NewMessage.From.Add(MailboxAddress.Parse(EmailFrom))
                     ' The first address goes in To and the rest go in Cc. Blank entries are
                     ' skipped only after the first.
-                    NewMessage.To.Add(New MailboxAddress(EmailTo(0).Trim))
+                    NewMessage.To.Add(MailboxAddress.Parse(EmailTo(0).Trim))
                     If EmailTo.Count > 1 Then
                         ' The counter is a Byte, so EmailTo can hold at most 256 entries. A larger
                         ' list overflows here.
                         For f As Byte = 1 To EmailTo.Count - 1
                             If EmailTo(f).Trim = "" Then Continue For
-                            NewMessage.Cc.Add(New MailboxAddress(EmailTo(f).Trim))
+                            NewMessage.Cc.Add(MailboxAddress.Parse(EmailTo(f).Trim))
                         Next
                     End If
                     NewMessage.Subject = Subject

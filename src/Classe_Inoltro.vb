@@ -176,7 +176,7 @@ Public Class Classe_Inoltro
                 ' Mode 1 attaches the XML, 2 the PDF, and 3 both. Values above 3 attach only the
                 ' PDF, and 0 or less attaches nothing.
                 If Val(Email(4)) = 1 Or Val(Email(4)) = 3 Then
-                    Allegati.Add(SetPercorso(PathArchivioInvio, Cartella.Spedizione) & "\" & DB("nomefilexlm"))
+                    Allegati.Add(New System.Net.Mail.Attachment(SetPercorso(PathArchivioInvio, Cartella.Spedizione) & "\" & DB("nomefilexlm")))
                 End If
                 If Val(Email(4)) > 1 Then
                     ' GetFiles throws if the year folder is missing, which ends in a False return.
@@ -191,7 +191,7 @@ Public Class Classe_Inoltro
                     Next
 
                     If DocPdf <> "" Then
-                        Allegati.Add(DocPdf)
+                        Allegati.Add(New System.Net.Mail.Attachment(DocPdf))
                     Else
                         ' A missing PDF aborts the whole send, and the method returns False.
                         Throw New Exception("File not found exception")

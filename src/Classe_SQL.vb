@@ -307,6 +307,51 @@ Friend Class Classe_SQL
     End Function
 
 
+    <ComponentModel.Description("Serve per Eseguire una Query che restituisce un solo valore (prima colonna della prima riga); esegue anche Query di UPDATE")>
+    Function EseguiQuerySingoloRisultato(SQL As String, Optional Transazione As SqlTransaction = Nothing, Optional CN_DB As SqlConnection = Nothing) As String
+        Dim TR_Locale As SqlTransaction = Nothing
+        Try
+            ERRORE = ""
+
+            Dim TR_Esterno As Boolean
+            Dim CN_Lavoro As SqlConnection = Nothing
+            If IsNothing(Transazione) Then
+                TR_Esterno = False
+                If IsNothing(CN_DB) = False Then
+                    If CN_DB.State <> ConnectionState.Open Then CN_DB.Open()
+                    CN_Lavoro = CN_DB
+                ElseIf IsNothing(CNInterno) = False AndAlso CNInterno.State = ConnectionState.Open Then
+                    CN_Lavoro = CNInterno
+                Else
+                    CN_Lavoro = CreaConnessioneDB()
+                End If
+            Else
+                If IsNothing(CN_DB) Then Return Nothing
+                TR_Esterno = True
+            End If
+
+            Dim CMD As SqlCommand
+            If TR_Esterno = True Then
+                CMD = New SqlCommand(SQL, CN_DB, Transazione)
+            Else
+                TR_Locale = CN_Lavoro.BeginTransaction
+                CMD = New SqlCommand(SQL, CN_Lavoro, TR_Locale)
+            End If
+
+            ' Nothing (no row) and DBNull both give "".
+            Dim Valore As String = Convert.ToString(CMD.ExecuteScalar)
+            If TR_Esterno = False Then TR_Locale.Commit()
+            CMD.Dispose()
+            Return Valore
+        Catch ex As Exception
+            ERRORE = ex.Message
+            If TR_Locale IsNot Nothing Then TR_Locale.Rollback()
+            Return Nothing
+        End Try
+
+    End Function
+
+
     <ComponentModel.Description("Serve per Eseguire una Query senza nessun risultato di Ritorno, Per Esempio una Query di DELETE o UPDATE")>
     Function EseguiQueryIdentityInsert(SQL As String, Optional Transazione As SqlTransaction = Nothing, Optional CN_DB As SqlConnection = Nothing) As Long
         Try

@@ -82,7 +82,7 @@ Public Class Classe_ZIP
             Dim ext As String
             Dim NameZip As String
 
-            If (ZipMode = ZipFileMode.Single) Then
+            If (ZipMode = ZipFileMode.AllFilesSeparate) Then
                 For Each File As String In Files
                     Using oZip As New ZipFile()
                         ext = File.Substring(File.LastIndexOf("."))

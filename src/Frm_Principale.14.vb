@@ -1,4 +1,4 @@
-Imports System.ComponentModel
+Imports System.ComponentModel, IO = System.IO
 Imports System.Drawing.Drawing2D
 Imports System.Text
 Imports System.Xml

@@ -115,7 +115,7 @@ Partial Public Class Frm_Principale
             Me.GridFE2.ResumeLayout(True)
 
         Catch ex As Exception
-            LOG("ERRORE DisegnaGridRic -" & ex.Message)
+            Debug.LOG("ERRORE DisegnaGridRic -" & ex.Message)
         End Try
 
     End Sub
@@ -147,7 +147,7 @@ Partial Public Class Frm_Principale
             CmdCancellaFiltri.Tag = IIf(FiltroConta > 0, 0, 1)
 
             If FiltroConta > 0 Then
-                LOG("Applicazione del filtro nella griglia In ricezione")
+                Debug.LOG("Applicazione del filtro nella griglia In ricezione")
                 CmdCancellaFiltri.Enabled = True
 
                 Me.GridFE2.SuspendLayout()
@@ -169,9 +169,9 @@ Partial Public Class Frm_Principale
                         filtrodaaggiungere &= " AND (datafe >= #" & DtpDa2.Value.ToString("yyyy/MM/dd") & "# AND datafe <= #" & IIf(RbtPeriodo5.Checked, DtpDa2.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA2.Value.ToString("yyyy/MM/dd")) & "#)"
                     End If
 
-                    LOG(F5)
+                    Debug.LOG(F5)
                 Else
-                    LOG("Filtra per " & IIf(RbtPeriodo5.Checked, "il giorno " & Periodo.Split(",")(0), "il periodo " & Periodo.Split(",")(0) & " - " & Periodo.Split(",")(1)))
+                    Debug.LOG("Filtra per " & IIf(RbtPeriodo5.Checked, "il giorno " & Periodo.Split(",")(0), "il periodo " & Periodo.Split(",")(0) & " - " & Periodo.Split(",")(1)))
                     Filtri.Add(IIf(RbtPeriodo5.Checked, "Giorno " & Periodo.Split(",")(0), "Periodo (" & Periodo.Split(",")(0) & "-" & Periodo.Split(",")(1) & ")"))
                     filtrodaaggiungere = "(datafe >= #" & DtpDa2.Value.ToString("yyyy/MM/dd") & "# AND datafe <= #" & IIf(RbtPeriodo5.Checked, DtpDa2.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA2.Value.ToString("yyyy/MM/dd")) & "#)"
                 End If
@@ -205,13 +205,12 @@ Partial Public Class Frm_Principale
             Return Filtri
 
         Catch ex As Exception
-            LOG("ERRORE FiltroGridRic -" & ex.Message)
+            Debug.LOG("ERRORE FiltroGridRic -" & ex.Message)
             Return New List(Of String)
         End Try
 
     End Function
 
-    Private Delegate Sub SetRowFilterCallback(ByVal DView As DataView, ByVal RowFilter As String)
     ''' <summary>
     ''' The Tmp fields shared by these helpers are overwritten on every call. They only carry
     ''' the argument into the marshalled call.
@@ -230,7 +229,6 @@ Partial Public Class Frm_Principale
 
     End Sub
 
-    Private Delegate Function GetTagCallback(ByVal Control As Control)
     Private Function GetTagControl(Control As Control)
         CtlTmp = Control
 
@@ -245,7 +243,6 @@ Partial Public Class Frm_Principale
 
     End Function
 
-    Private Delegate Sub SetTextLabelCallback(ByVal Label As Label, ByVal Text As String)
     Private Sub SetTextLabel(Label As Label, Text As String)
         LblTmp = Label
 
@@ -291,7 +288,6 @@ Partial Public Class Frm_Principale
 
     End Sub
 
-    Private Delegate Function SelectedTabControlCallback(ByVal Control As Control)
     Private Function SelectedTabPageControl(Control As Control) As TabPage
         TbcTmp = Control
 
@@ -346,9 +342,9 @@ Partial Public Class Frm_Principale
     ''' <param name="Col">Colonna della riga in cui cercare un elemento della lista (Value)</param>
     ''' <param name="Value">Lista di valori che individua la colonna da trovare</param>
     Private Function FindRow(Row As DataGridViewRow, Col As Integer, Value As List(Of Byte)) As Boolean
-        ' True as soon as any listed value equals the cell value. The equality is the
-        ' late-bound VB comparison, not a typed one.
-        Return (Value.Any(Function(item) Row.Cells(Col).Value = item))
+        ' True as soon as any listed value equals the cell Tag, where the grid keeps the state
+        ' (BtnEsito.Tag 1-7). The equality is the late-bound VB comparison, not a typed one.
+        Return (Value.Any(Function(item) Row.Cells(Col).Tag = item))
     End Function
 
     Private Function FindRow(Rows As List(Of DataGridViewRow), Col As Integer, Value As String) As DataGridViewRow

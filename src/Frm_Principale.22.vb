@@ -1,5 +1,5 @@
 Imports System.Data.SqlClient
-Imports System.IO
+Imports System.IO, IO = System.IO
 Imports System.Xml
 Imports Ionic.Zip
 Imports MimeKit

@@ -245,6 +245,18 @@ Partial Public Class Frm_Principale
             GridFE2.Focus()
         End If
     End Sub
+    Private Sub InoltraDocumenti()
+        ' Apre il pannello di inoltro dei documenti selezionati; CmdOK3 e CmdAnnulla3 lo chiudono e riabilitano il tab
+        PanelDOC.Parent = SplitContainerMain.Panel2
+        TabControlMain.SelectedTab.Enabled = False
+        CmdAnnulla3.Tag = ""
+        ChkInviaPDF.Enabled = TabControlMain.SelectedTab Is TabSpedizione
+        PanelDOC.Location = New Point((TabControlMain.Width - PanelDOC.Width) \ 2, (Me.Height - PanelDOC.Height) \ 2 - SystemInformation.MenuHeight)
+        PanelDOC.Visible = True
+        PanelDOC.BringToFront()
+        TxtDestinatarioInvio.Focus()
+        CancelButton = CmdAnnulla3
+    End Sub
     ''' <summary>
     ''' In reception every found row counts whatever its outcome; on any error 0 is returned, which
     ''' lets the outcome check above pass.

@@ -26,11 +26,6 @@ Partial Public Class Frm_Principale
 
 #Region "Variables"
 
-    Private Const WM_LBUTTONDOWN As Integer = &H201
-    Private Const WM_RBUTTONDOWN As Integer = &H204
-    Private Const WM_MBUTTONDOWN As Integer = &H207
-    Private Const WM_XBUTTONDOWN As Integer = &H20B
-
     ''' <summary>
     ''' Filled by Marshal.PtrToStructure from the hook's lParam. Field order and sizes are what the
     ''' marshaller reads, so do not reorder or retype them.

@@ -44,6 +44,7 @@ Partial Class Frm_Principale
         'ChkIgnoraEsiti
         '
         Me.ChkIgnoraEsiti.AutoSize = True
+        Me.ChkIgnoraEsiti.AutoCheck = False
         Me.ChkIgnoraEsiti.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.ChkIgnoraEsiti.Location = New System.Drawing.Point(13, 255)
         Me.ChkIgnoraEsiti.Name = "ChkIgnoraEsiti"

@@ -37,7 +37,7 @@ Partial Public Class Frm_Principale
         If sender.Text = "0" Then sender.Text = sender.Tag
     End Sub
 
-    Private Sub TxtCampiPEC_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles ChkSSL.Validating, TxtEmailMittente.Validating, TxtSMTPHost.Validating, TxtPECPassword.Validating, TxtPECAccount.Validating, TxtNomeVisualizzato.Validating, TxtEmailDestinatario.Validating, TxtReceiveHost.Validating, TxtConnessione.Validating
+    Private Sub TxtCampiPEC_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles ChkSSL.Validating, TxtEmailMittente.Validating, TxtSMTPHost.Validating, TxtPECPassword.Validating, TxtPECAccount.Validating, TxtNomeVisualizzato.Validating, TxtEmailDestinatario.Validating, TxtReceiveHost.Validating, TxtConnessione.Validating, TxtOggettoInvio.Validating, TxtDescrizioneInvio.Validating
         ' Blank text falls back to the Tag, then the result is trimmed.
         If sender.Text.Trim = "" Then sender.Text = sender.Tag
         sender.Text = sender.Text.Trim

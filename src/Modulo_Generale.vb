@@ -208,7 +208,7 @@ Module Modulo_Generale
                         'ArgoPrincipale: una tra => INOLTRA_EMAIL_PROGRAMMA || INOLTRA_EMAIL_FATEL
                         'ArgoSecondario: (variabile a seconda dell'argomento principale => id oppure filename)
 
-                        Dim TipoInoltro As InoltroAllegati = IIf(args(0) = "INOLTRA_EMAIL_PROGRAMMA", InoltroAllegati.FileSelezionati, InoltroAllegati.FileFatEl)
+                        Dim TipoInoltro As InoltroEmail = IIf(args(0) = "INOLTRA_EMAIL_PROGRAMMA", InoltroEmail.AltroProgramma, InoltroEmail.FatEl)
                         ' The second argument is a list separated by '|'; for example
                         ' "A.XML|B.XML" gives two items.
                         Dim Inoltro As New Classe_Inoltro(TipoInoltro, args(1).Split("|"))
@@ -346,7 +346,7 @@ Module Modulo_Generale
             ' Fields are taken by position after splitting on ';': 1 server, 2 user, 3 password, 4
             ' database. Each value is the text between the first and second '=', so
             ' "P=x;S=SRV;U=usr;W=pwd;D=db" gives SRV, usr, pwd and db.
-            ConnDB.SQLConnect = connessione.Trim.Split(";")(1).Split("=")(1)
+            ConnDB.DominioServer = connessione.Trim.Split(";")(1).Split("=")(1)
             Debug.LOG("SQL = " & ConnDB.SQLConnect)
             ConnDB.Database = connessione.Trim.Split(";")(4).Split("=")(1)
             Debug.LOG("Istanza = " & ConnDB.DominioServer)
@@ -662,7 +662,7 @@ Module Modulo_Generale
 
 #Region "Funzioni di Visualizzazione"
 
-    Friend Function CaricaDataView(ByVal DatiTabella As TabelleFE, ByVal IDAzienda As Integer, ByVal ID As Integer, Optional ByVal AltraCondizione As Integer = -1, Optional ByVal Table As DataView = Nothing, Optional ByVal AttivaLimite As Boolean = False) As DataView
+    Friend Function CaricaDataView(ByVal DatiTabella As TabelleFE, Optional ByVal IDAzienda As Integer = 0, Optional ByVal ID As Integer = 0, Optional ByVal AltraCondizione As Integer = -1, Optional ByVal Table As DataView = Nothing, Optional ByVal AttivaLimite As Boolean = False) As DataView
         'Carica i record della tabella inserita (DatiTabella) con la condizione della ditta (IDAzienda). Utile in tutte le funzioni. I parametri ID e AltraCondizione sono opzionali.
         Dim sql As String = "SELECT * FROM " & DatiTabella.ToString()
         Dim sqltmp As String = ""
