@@ -53,7 +53,7 @@ Public Class Classe_DataReader
 
             Dim CM As New SqlClient.SqlCommand(SQL, CN)
 
-            Dim SqlDR As SqlClient.SqlDataReader = CM.ExecuteReader
+            Dim SqlDR As SqlClient.SqlDataReader = CM.ExecuteReader(CommandBehavior.CloseConnection)
 
             DataReader = SqlDR
 

@@ -284,6 +284,8 @@ Friend Class Classe_SQL
             If TR_Esterno = False Then
                 TR_Locale.Commit()
                 If IsNothing(CN_DB) = True Then
+                    ' The connection made here goes back to the pool.
+                    If CN_Lavoro IsNot CNInterno Then CN_Lavoro.Close()
                 End If
 7:
             End If
@@ -342,6 +344,7 @@ Friend Class Classe_SQL
             Dim Valore As String = Convert.ToString(CMD.ExecuteScalar)
             If TR_Esterno = False Then TR_Locale.Commit()
             CMD.Dispose()
+            If CN_Lavoro IsNot CN_DB AndAlso CN_Lavoro IsNot CNInterno Then CN_Lavoro.Close()
             Return Valore
         Catch ex As Exception
             ERRORE = ex.Message

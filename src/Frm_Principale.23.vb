@@ -369,16 +369,25 @@ Partial Public Class Frm_Principale
         HookProcess = New HookProcessCallBack(AddressOf MouseHookProc)
         ' Passing IntPtr.Zero with the current native thread id makes the hook local to this UI
         ' thread instead of global.
-        HookMouse = SetWindowsHookEx(7, HookProcess, IntPtr.Zero, GetCurrentThreadId()) ' 7 = WH_MOUSE
+        Try
+            HookMouse = SetWindowsHookEx(7, HookProcess, IntPtr.Zero, GetCurrentThreadId()) ' 7 = WH_MOUSE
+        Catch ex As Exception
+            ' Without user32 (e.g. under Mono) no hook is installed; the panels close with their own buttons.
+            Debug.LOG("ERRORE StartMouseHookProc -" & ex.Message)
+        End Try
         If HookMouse.Equals(0) Then
             ' Error
         End If
     End Sub
     Private Sub StopMouseHookProc()
         ' HookMouse is reset only when the unhook succeeds; on failure the old handle is kept.
-        If Not UnhookWindowsHookEx(HookMouse).Equals(False) Then
-            HookMouse = 0
-        End If
+        Try
+            If Not UnhookWindowsHookEx(HookMouse).Equals(False) Then
+                HookMouse = 0
+            End If
+        Catch ex As Exception
+            Debug.LOG("ERRORE StopMouseHookProc -" & ex.Message)
+        End Try
     End Sub
 #End Region
 

@@ -28,6 +28,11 @@ Partial Public Class Frm_Principale
 
             Icon = ConvertBitmapToIcon(ResizeImage(My.Resources.Logo, 128, 128, False))
 
+            ' The tag tells TimerSegnalazioni_Tick which message to show after a caught exception;
+            ' "Load" covers failures from here, the connection string first, until the parameters
+            ' start being read.
+            TimerSegnalazioni.Tag = "Load"
+
             ' Programs without a case here skip the connection string check.
             Dim Prg As NomeProgramma = RicercaConfigurazione()
             Select Case Prg
@@ -41,10 +46,6 @@ Partial Public Class Frm_Principale
                     If Not LeggiSQLConnString_Oliged() Then Throw New Exception("Stringa di connessione errata")
                     Exit Select
             End Select
-
-            ' The tag tells TimerSegnalazioni_Tick which message to show after a caught exception;
-            ' "Load" covers failures from here until the parameters start being read.
-            TimerSegnalazioni.Tag = "Load"
 
             CaricaComboProtocolli()
 
@@ -225,6 +226,8 @@ Partial Public Class Frm_Principale
     End Sub
 
     Private Sub Frm_Principale_Shown(sender As System.Object, e As System.EventArgs) Handles Me.Shown
+        ' After a failed Load the timer shows the notice and closes the form.
+        If TimerSegnalazioni.Enabled Then Exit Sub
         StatusLabelVersione.Text = Text & " - v " & Application.ProductVersion
 
         StatusLabelDatabase.Width = StatusStrip.Width - (StatusLabelVersione.Width + 15)

@@ -651,6 +651,7 @@ Module Modulo_Generale
         Try
             Using DA As New SqlDataAdapter(sql, ConnDB.CreaConnessioneDB)
                 DA.Fill(DT)
+                DA.SelectCommand.Connection.Close()
             End Using
             Return New DataView(DT)
         Catch ex As Exception
@@ -719,6 +720,7 @@ Module Modulo_Generale
             If Not Table Is Nothing Then DT = Table.ToTable()
             Using DA As New SqlDataAdapter(sql, ConnDB.CreaConnessioneDB)
                 DA.Fill(DT)
+                DA.SelectCommand.Connection.Close()
             End Using
             ' The view is sorted the same way as the SQL, so appended pages stay in order.
             Return New DataView(DT) With {.Sort = IIf(DatiTabella = TabelleFE.FAT_ELLOG, "ditta ASC, tipo_file ASC, id DESC", "ditta ASC, id DESC")}
@@ -758,6 +760,7 @@ Module Modulo_Generale
                     Next
                 End If
                 DA.Fill(DT)
+                DA.SelectCommand.Connection.Close()
             End Using
             Return New DataView(DT) With {.Sort = IIf(DatiTabella = TabelleFE.FAT_ELLOG, "ditta ASC, tipo_file ASC, id DESC", "ditta ASC, id DESC")}
         Catch ex As Exception

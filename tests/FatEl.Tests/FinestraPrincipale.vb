@@ -1,0 +1,35 @@
+Imports System.IO
+Imports Xunit
+
+''' <summary>Start of the main window (issue: build, start).</summary>
+Public Class FinestraPrincipale
+    Implements IClassFixture(Of Ambiente)
+
+    <Fact>
+    Public Sub SiApreEMostraLeAziendeDelDatabase()
+        Ambiente.NuovoAvvio()
+        Using F As New Frm_Principale
+            F.Show()
+            Ambiente.Attendi(3000)
+            Assert.True(F.Visible)
+            Assert.Equal(2, F.CboAzienda.Items.Count)
+            F.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SenzaDatabaseAvvisaEChiude()
+        Ambiente.ScriviConfigurazione(Application.StartupPath, "Conf.ini", "127.0.0.1,14399" & vbLf & "sa" & vbLf & "pw" & vbLf & "-" & vbLf & "FATEL" & vbLf)
+        Try
+            Ambiente.NuovoAvvio()
+            Using F As New Frm_Principale
+                F.Show()
+                Dim Avvisi As List(Of String) = Ambiente.AttendiChiusura(F, 30000)
+                Assert.Contains("Stringa di connessione non corretta!", Avvisi)
+            End Using
+        Finally
+            Ambiente.ScriviOliged(Application.StartupPath)
+        End Try
+    End Sub
+
+End Class
