@@ -13,7 +13,7 @@ Imports Xunit
 Public Class Ambiente
     Implements IDisposable
 
-    Public Const PortaSQL As Integer = 14331
+    Public Shared ReadOnly PortaSQL As Integer = Val(If(Environment.GetEnvironmentVariable("FATEL_TEST_SQL_PORT"), "14331"))
     Public Shared ReadOnly CartellaTest As String = Path.GetDirectoryName(GetType(Ambiente).Assembly.Location)
     Public Shared ReadOnly Radice As String = Path.GetFullPath(Path.Combine(CartellaTest, "../../../../.."))
     Public Shared ReadOnly StatoPosta As String = If(Environment.GetEnvironmentVariable("FATEL_MAIL_STATE"), "/tmp/fatel-mail")
