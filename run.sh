@@ -26,11 +26,6 @@ servers() {
         echo $! > "$STATE/sqlserver.pid"
         for i in $(seq 100); do (exec 3<>/dev/tcp/127.0.0.1/$SQLPORT) 2>/dev/null && break; sleep 0.2; done
     fi
-    # The SdI stand-in answers every invoice that reaches its mailbox.
-    if ! [ -f "$STATE/sdi.pid" ] || ! kill -0 "$(cat "$STATE/sdi.pid")" 2>/dev/null; then
-        nohup bash -c "while true; do dotnet '$ROOT/stubs/SdI/bin/Debug/net10.0/SdI.dll' --maildir '$STATE/mail'; sleep 5; done" > "$STATE/sdi.log" 2>&1 &
-        echo $! > "$STATE/sdi.pid"
-    fi
 }
 
 stop() {
@@ -56,6 +51,11 @@ case "${1:-start}" in
     start)
         shift || true
         build; servers; layout
+        # The SdI stand-in answers every invoice that reaches its mailbox.
+        if ! [ -f "$STATE/sdi.pid" ] || ! kill -0 "$(cat "$STATE/sdi.pid")" 2>/dev/null; then
+            nohup bash -c "while true; do dotnet '$ROOT/stubs/SdI/bin/Debug/net10.0/SdI.dll' --maildir '$STATE/mail'; sleep 5; done" > "$STATE/sdi.log" 2>&1 &
+            echo $! > "$STATE/sdi.pid"
+        fi
         cd "$RUN"
         export PATH="$RUN:$PATH"
         if [ -n "$DISPLAY" ]; then mono FatEl.exe "$@"; else xvfb-run -a -s "-screen 0 1400x900x24" mono FatEl.exe "$@"; fi ;;
