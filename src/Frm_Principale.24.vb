@@ -542,16 +542,20 @@ Partial Public Class Frm_Principale
 
         Friend Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
             If m.Msg = WM_MOUSEWHEEL Then
-                ' The wheel message carries screen coordinates in lParam: the low word is X and
-                ' the high word is Y. For example, lParam &H00C80064 gives X = 100 and Y = 200.
-                Dim hWnd As IntPtr = WindowFromPoint(New Point(m.LParam.ToInt32() And &HFFFF, m.LParam.ToInt32() >> 16))
-                ' The message is forwarded only when the window under the pointer is a different
-                ' window and is a Windows Forms control. Returning True then stops the original
-                ' message, and returning False lets normal dispatch go ahead.
-                If hWnd <> IntPtr.Zero AndAlso hWnd <> m.HWnd AndAlso Control.FromHandle(hWnd) IsNot Nothing Then
-                    SendMessage(hWnd, m.Msg, m.WParam, m.LParam)
-                    Return True
-                End If
+                Try
+                    ' The wheel message carries screen coordinates in lParam: the low word is X and
+                    ' the high word is Y. For example, lParam &H00C80064 gives X = 100 and Y = 200.
+                    Dim hWnd As IntPtr = WindowFromPoint(New Point(m.LParam.ToInt32() And &HFFFF, m.LParam.ToInt32() >> 16))
+                    ' The message is forwarded only when the window under the pointer is a different
+                    ' window and is a Windows Forms control. Returning True then stops the original
+                    ' message, and returning False lets normal dispatch go ahead.
+                    If hWnd <> IntPtr.Zero AndAlso hWnd <> m.HWnd AndAlso Control.FromHandle(hWnd) IsNot Nothing Then
+                        SendMessage(hWnd, m.Msg, m.WParam, m.LParam)
+                        Return True
+                    End If
+                Catch ex As Exception
+                    ' Without user32 (e.g. under Mono) the wheel goes to the control under focus.
+                End Try
             End If
             Return False
         End Function

@@ -31,7 +31,12 @@ Partial Public Class Frm_Principale
             TabControlMain.SelectedTab = Pagina
             ' Al primo accesso le tabelle vengono caricate come con i pulsanti di aggiornamento
             If HeaderFE Is Nothing Then
-                If sender Is RD1 Then CmdAggiornaSpedizioni_Click(CmdAggiornaSpedizioni, EventArgs.Empty) Else CmdAggiornaRicezioni_Click(CmdAggiornaRicezioni, EventArgs.Empty)
+                LogFE = CaricaDataView(TabelleFE.FAT_ELLOG, 0, 0, 0, Nothing, True)
+                HeaderFE = CaricaDataView(TabelleFE.FAT_EL, 0, 0, -1, Nothing, True)
+                DocumentiFE = CaricaDataView(TabelleFE.FAT_ARCARR, 0, 0, -1, Nothing, True)
+            End If
+            If CboAzienda.SelectedIndex < 0 Then
+                CboAzienda.SelectedIndex = 0
             ElseIf Not TabelleInCaricamento Then
                 CboAzienda_SelectedIndexChanged(CboAzienda, EventArgs.Empty)
             End If

@@ -69,6 +69,11 @@ Public Class Ambiente
         Return Modulo_Generale.ConnDB.EseguiQuerySingoloRisultato(Sql)
     End Function
 
+    ''' <summary>Raises a control's event as a user action would (e.g. "OnMouseClick", "OnValidating").</summary>
+    Public Shared Sub Evento(Controllo As Control, Metodo As String, Argomenti As EventArgs)
+        GetType(Control).GetMethod(Metodo, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Controllo, {Argomenti})
+    End Sub
+
     ''' <summary>Lets the forms handle their pending messages for a while.</summary>
     Public Shared Sub Attendi(Millisecondi As Integer)
         Dim Fine As Date = Now.AddMilliseconds(Millisecondi)

@@ -1,0 +1,83 @@
+Imports System.ComponentModel
+Imports Xunit
+
+''' <summary>The main window's sections, grid and forward panel (issue: events no code handled).</summary>
+Public Class Navigazione
+    Implements IClassFixture(Of Ambiente)
+
+    Private Shared Function Apri() As Frm_Principale
+        Ambiente.NuovoAvvio()
+        Dim F As New Frm_Principale
+        F.Show()
+        Ambiente.Attendi(2000)
+        F.RD1.Checked = True
+        Ambiente.Attendi(1000)
+        Return F
+    End Function
+
+    Private Shared Function Id(F As Frm_Principale, Riga As Integer) As Integer
+        Return F.GridFE1.Rows(Riga).Cells("id").Value
+    End Function
+
+    <Fact>
+    Public Sub DocumentiInSpedizioneConValoriEStato()
+        Using F As Frm_Principale = Apri()
+            Assert.Same(F.TabSpedizione, F.TabControlMain.SelectedTab)
+            ' Company 1: invoices 1-5 are recent, 6 is older than the threshold.
+            Assert.Equal({5, 4, 3, 2, 1}, Enumerable.Range(0, F.GridFE1.RowCount).Select(Function(R) Id(F, R)))
+            Dim Generata As DataGridViewRow = F.GridFE1.Rows(4)
+            Assert.Equal("IT01234567890_00001.xml", Generata.Cells("nomefilexlm").Value)
+            Assert.Equal("Gamma Costruzioni Srl", Generata.Cells("Denominazione_dest").Value)
+            Assert.Equal({1, 1, 1, 4, 3}, F.GridFE1.Rows.Cast(Of DataGridViewRow).Select(Function(R) CInt(R.Cells("BtnEsito").Tag)))
+            F.CmdSoglia.PerformClick()
+            Assert.Equal(6, Id(F, 0))
+            Assert.Equal(6, F.GridFE1.RowCount)
+            F.CmdEsci1.PerformClick()
+            Assert.Same(F.TabMain, F.TabControlMain.SelectedTab)
+            Assert.False(F.RD1.Checked)
+            F.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IlPannelloDiInoltroRifiutaUnDestinatarioErrato()
+        Using F As Frm_Principale = Apri()
+            F.CmdTutti.PerformClick()
+            F.CmdInviaDocumenti1.PerformClick()
+            Assert.True(F.PanelDOC.Visible)
+            F.TxtDestinatarioInvio.Text = "studio@pec.studio.test;studio-pec"
+            Dim Verifica As New CancelEventArgs
+            Ambiente.Evento(F.TxtDestinatarioInvio, "OnValidating", Verifica)
+            Assert.True(Verifica.Cancel)
+            F.TxtDestinatarioInvio.Text = "studio@pec.studio.test"
+            Verifica.Cancel = False
+            Ambiente.Evento(F.TxtDestinatarioInvio, "OnValidating", Verifica)
+            Assert.False(Verifica.Cancel)
+            F.CmdAnnulla3.PerformClick()
+            Assert.False(F.PanelDOC.Visible)
+            F.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IgnorareGliEsitiRichiedeTreClick()
+        Using F As Frm_Principale = Apri()
+            Dim Clic As Action = Sub() Ambiente.Evento(F.ChkIgnoraEsiti, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+            Clic() : Clic()
+            Assert.False(F.ChkIgnoraEsiti.Checked)
+            Clic()
+            Assert.True(F.ChkIgnoraEsiti.Checked)
+            Clic()
+            Assert.False(F.ChkIgnoraEsiti.Checked)
+            ' Unchecked by the program, it takes three clicks again.
+            Clic() : Clic() : Clic()
+            F.ChkIgnoraEsiti.Checked = False
+            Clic() : Clic()
+            Assert.False(F.ChkIgnoraEsiti.Checked)
+            Clic()
+            Assert.True(F.ChkIgnoraEsiti.Checked)
+            F.Close()
+        End Using
+    End Sub
+
+End Class
