@@ -41,6 +41,8 @@ Partial Public Class Frm_Principale
                 CboAzienda_SelectedIndexChanged(CboAzienda, EventArgs.Empty)
             End If
             ComandiPanel_Click(IIf(sender Is RD1, CmdReset1, CmdReset2), EventArgs.Empty)
+            PanelFiltri1.Visible = False
+            PanelFiltri2.Visible = False
         Catch ex As Exception
             Debug.LOG("ERRORE RD_CheckedChanged (" & sender.Name & ") -" & ex.Message)
         End Try
