@@ -32,6 +32,8 @@ Public Class Ambiente
                 Threading.Thread.Sleep(200)
             End Try
         Next
+        ' Connections pooled by an earlier class point at the stand-in that class stopped.
+        Data.SqlClient.SqlConnection.ClearAllPools()
         For Each Cartella As String In {CartellaTest, Application.StartupPath}
             ScriviOliged(Cartella)
             Directory.CreateDirectory(Path.Combine(Cartella, "Archivio_XSL"))

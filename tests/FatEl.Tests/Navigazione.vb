@@ -5,7 +5,7 @@ Imports Xunit
 Public Class Navigazione
     Implements IClassFixture(Of Ambiente)
 
-    Private Shared Function Apri() As Frm_Principale
+    Friend Shared Function Apri() As Frm_Principale
         Ambiente.NuovoAvvio()
         Dim F As New Frm_Principale
         F.Show()
@@ -76,6 +76,28 @@ Public Class Navigazione
             Assert.False(F.ChkIgnoraEsiti.Checked)
             Clic()
             Assert.True(F.ChkIgnoraEsiti.Checked)
+            F.Close()
+        End Using
+    End Sub
+
+End Class
+
+''' <summary>The sending grid past its first page, on a database of its own.</summary>
+Public Class CaricamentoInBackground
+    Implements IClassFixture(Of Ambiente)
+
+    <Fact>
+    Public Sub OltreLePrimeCentoRigheIlRestoArrivaInBackground()
+        For Id As Integer = 1000 To 1119
+            Assert.True(Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("INSERT INTO FAT_EL (ditta, id, tipodoc, numerodoc, datadoc, oradoc) VALUES (1, " & Id & ", 'Fattura', '" & Id & "', '01/12/2026', '10:00')"))
+        Next
+        Using F As Frm_Principale = Navigazione.Apri()
+            Dim Fine As Date = Now.AddSeconds(60)
+            Do While F.GridFE1.RowCount < 125 AndAlso Now < Fine
+                Ambiente.Attendi(200)
+            Loop
+            Assert.Equal(125, F.GridFE1.RowCount)
+            Assert.Equal(1, F.GridFE1.Rows(124).Cells("id").Value)
             F.Close()
         End Using
     End Sub
