@@ -218,8 +218,7 @@ Partial Public Class Frm_Principale
         Try
             Dim Logs As DataView = CaricaDataView(TabelleFE.FAT_ELLOG)
             If Logs IsNot Nothing Then
-                Dim LogTab As New DataView(Logs.ToTable) With {.RowFilter = "ditta = " & e.Argument(1) & " AND tipo_file = " & IIf(Spedizione, "0", "1")}
-                Dim GLogs As New DataView(LogTab.ToTable) With {.Sort = "ditta ASC, tipo_file ASC, id DESC"}
+                Dim GLogs As New DataView(Logs.ToTable) With {.RowFilter = "ditta = " & e.Argument(1) & " AND tipo_file = " & IIf(Spedizione, "0", "1"), .Sort = Logs.Sort}
                 LogFE = Logs
                 If Spedizione Then GLogs1 = GLogs Else GLogs2 = GLogs
             End If

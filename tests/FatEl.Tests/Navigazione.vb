@@ -29,6 +29,13 @@ Public Class Navigazione
             Assert.Equal("IT01234567890_00001.xml", Generata.Cells("nomefilexlm").Value)
             Assert.Equal("Gamma Costruzioni Srl", Generata.Cells("Denominazione_dest").Value)
             Assert.Equal({1, 1, 1, 4, 3}, F.GridFE1.Rows.Cast(Of DataGridViewRow).Select(Function(R) CInt(R.Cells("BtnEsito").Tag)))
+            ' Keyboard: space ticks the current row, a letter starts the search.
+            F.GridFE1.CurrentCell = F.GridFE1.Rows(4).Cells("id")
+            Ambiente.Evento(F.GridFE1, "OnKeyPress", New KeyPressEventArgs(" "c))
+            Assert.Equal(1, F.GridFE1.Rows(4).Cells(0).Tag)
+            Ambiente.Evento(F.GridFE1, "OnKeyPress", New KeyPressEventArgs("G"c))
+            Assert.Equal("G", F.TxtRicercaDati.Text)
+            Assert.Equal(1, F.GridFE1.CurrentRow.Index)
             F.CmdSoglia.PerformClick()
             Assert.Equal(6, Id(F, 0))
             Assert.Equal(6, F.GridFE1.RowCount)
