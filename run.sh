@@ -42,6 +42,8 @@ layout() {
 <?xml version="1.0" encoding="utf-8"?>
 <Oliged dataBaseName="FATEL"><DBServerName>127.0.0.1,$SQLPORT</DBServerName><DBUsername>sa</DBUsername><DBPassword>fatel</DBPassword></Oliged>
 EOF
+    # The XML files of the sample invoices already generated or sent (FatEl wrote them from the sample rows).
+    cp -r "$ROOT/stubs/SqlServer/Archivio_Invio" "$RUN/"
     # Mono starts a managed explorer.exe from the working folder, so the stand-in sits there and on PATH.
     cp "$ROOT/stubs/explorer/bin/Debug/net48/explorer.exe" "$RUN/"
     chmod +x "$RUN/explorer.exe"

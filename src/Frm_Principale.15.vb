@@ -132,6 +132,7 @@ Partial Public Class Frm_Principale
                     XSLViewer.Navigate(New Uri(Application.StartupPath & "\Archivio_XSL\" & HTMLFile))
                     XSLViewer.Refresh()
                     PDFDocumentViewer.LoadFromStream(HtmlToPdf(Application.StartupPath & "\Archivio_XSL\" & HTMLFile))
+                    ResetVisualizzazionePDF(PDFDocumentViewer.PageCount)
                 End Using
                 PDFDocumentViewer.Height = TabPDF.Height - (TlpPDF.Height + 4)
                 PanelXML.Bounds = New Rectangle(0, 0, Width, Height)

@@ -53,20 +53,21 @@ Partial Public Class Frm_Principale
 
                     Debug.LOG("Caricamento del file " & str)
 
-                    Dim fileList() As FileInfo = {New FileInfo(str)}
+                    ' Come per i file ricevuti via mail, il FileInfo descrive il file nella cartella di ricezione
+                    Dim fileList() As FileInfo = {New FileInfo(strPathRicezione & Path.GetFileName(str))}
 
                     ' The bytes are read into memory before the file is moved away from its
                     ' original path.
                     Dim attach As New Attachment(New MemoryStream(File.ReadAllBytes(str)), New ContentType("application/octet-stream; name=" &
-                                             str.Substring(str.LastIndexOf("\") + 1)))
+                                             Path.GetFileName(str)))
 
-                    Dim att As New AttacchedFile With {.File = str.Substring(str.LastIndexOf("\") + 1), .Attachment = attach, _
+                    Dim att As New AttacchedFile With {.File = Path.GetFileName(str), .Attachment = attach, _
                                                        .FileInfo = fileList}
 
                     ' A failed move, such as when the name already exists in the receiving folder,
                     ' jumps to the Catch. Files moved before it stay moved but are never loaded.
                     ' The path must end with a separator because the name is appended directly.
-                    File.Move(str, strPathRicezione & str.Substring(str.LastIndexOf("\") + 1))
+                    File.Move(str, strPathRicezione & Path.GetFileName(str))
 
                     allegatiList.Add(att)
 

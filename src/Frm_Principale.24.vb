@@ -542,6 +542,7 @@ Partial Public Class Frm_Principale
 
         Friend Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
             If m.Msg = WM_MOUSEWHEEL Then
+                Try
                 ' The wheel message carries screen coordinates in lParam: the low word is X and
                 ' the high word is Y. For example, lParam &H00C80064 gives X = 100 and Y = 200.
                 Dim hWnd As IntPtr = WindowFromPoint(New Point(m.LParam.ToInt32() And &HFFFF, m.LParam.ToInt32() >> 16))
@@ -552,6 +553,9 @@ Partial Public Class Frm_Principale
                     SendMessage(hWnd, m.Msg, m.WParam, m.LParam)
                     Return True
                 End If
+                Catch ex As Exception
+                    Debug.LOG("ERRORE MouseWheelRedirector -" & ex.Message)
+                End Try
             End If
             Return False
         End Function

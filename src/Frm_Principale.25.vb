@@ -29,8 +29,11 @@ Partial Public Class Frm_Principale
                 Ctl.BringToFront()
             Next
             TabControlMain.SelectedTab = Pagina
-            ' Al primo accesso le tabelle vengono caricate come con i pulsanti di aggiornamento
+            ' Al primo accesso le tabelle vengono caricate per la prima azienda come con i pulsanti di aggiornamento
             If HeaderFE Is Nothing Then
+                RemoveHandler CboAzienda.SelectedIndexChanged, AddressOf CboAzienda_SelectedIndexChanged
+                If CboAzienda.SelectedIndex < 0 Then CboAzienda.SelectedIndex = 0
+                AddHandler CboAzienda.SelectedIndexChanged, AddressOf CboAzienda_SelectedIndexChanged
                 If sender Is RD1 Then CmdAggiornaSpedizioni_Click(CmdAggiornaSpedizioni, EventArgs.Empty) Else CmdAggiornaRicezioni_Click(CmdAggiornaRicezioni, EventArgs.Empty)
             ElseIf Not TabelleInCaricamento Then
                 CboAzienda_SelectedIndexChanged(CboAzienda, EventArgs.Empty)

@@ -83,13 +83,13 @@ Partial Public Class Frm_Principale
     Private HookMouse As Integer
     Private MouseButtonClick As Integer
     Private LeftMouseButton As Boolean
-    Private IDSelezionati As List(Of Integer)
+    Private IDSelezionati As New List(Of Integer)
     Private GrdTmp As DataGridView
     Private CtlTmp As Control
     Private TbcTmp As TabControl
     Private LblTmp As Label
     Private DVTmp As DataView
-    Private MWR As MouseWheelRedirector
+    Private MWR As New MouseWheelRedirector
 
     ''' <summary>
     ''' This is the hook type passed to SetWindowsHookEx. WH_MOUSE sees mouse messages retrieved by

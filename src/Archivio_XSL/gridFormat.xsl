@@ -12,7 +12,7 @@
         <style type="text/css">
           body { font-family: Arial, sans-serif; font-size: 8pt; margin: 10px; }
           h1 { font-size: 11pt; }
-          table { border-collapse: collapse; width: 100%; }
+          table { border-collapse: collapse; }
           th { background-color: #dde4ee; text-align: left; }
           th, td { border: 1px solid #999999; padding: 2px 4px; vertical-align: top; }
         </style>

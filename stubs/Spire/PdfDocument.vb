@@ -32,13 +32,23 @@ Namespace Global.Spire.Pdf
         End Sub
 
         ''' <summary>Lays the HTML out on pages of the given size; a long table flows onto further pages.
-        ''' The Boolean and the layout format change nothing here.</summary>
+        ''' HTML wider than the page is fitted to its width, as Spire does: the page keeps its shape and grows
+        ''' in points, so a viewer or printer shows it scaled down. The Boolean and the layout format change nothing here.</summary>
         Public Sub LoadFromHTML(html As String, flag As Boolean, settings As PdfPageSettings, format As HtmlConverter.PdfHtmlLayoutFormat)
             Dim config As New PdfGenerateConfig()
-            config.ManualPageSize = New XSize(settings.Size.Width, settings.Size.Height)
-            config.SetMargins(20)
             ' Keeps each table row whole on one page.
             Dim css = PdfGenerator.ParseStyleSheet("tr, td { page-break-inside: avoid }", True)
+            Dim scale As Double = 1
+            Using container As New HtmlContainer()
+                container.MaxSize = New XSize(settings.Size.Width - 40, 0)
+                container.SetHtml(html, css)
+                Using measure As XGraphics = XGraphics.CreateMeasureContext(New XSize(settings.Size.Width, settings.Size.Height), XGraphicsUnit.Point, XPageDirection.Downwards)
+                    container.PerformLayout(measure)
+                End Using
+                scale = Math.Max(1, container.ActualSize.Width / (settings.Size.Width - 40))
+            End Using
+            config.ManualPageSize = New XSize(settings.Size.Width * scale, settings.Size.Height * scale)
+            config.SetMargins(20)
             _Doc = PdfGenerator.GeneratePdf(html, config, css, Nothing, Nothing)
         End Sub
 
