@@ -21,10 +21,10 @@ Partial Public Class Frm_Principale
                 Dim Str_SQL As String = ""
                 Select Case True
                     Case sender Is MenuDocDaGen
-                        ' Folder of the sent XML files; with ChkNoSottocartelle checked, the row's
+                        ' Folder of the sent XML files; unless ChkNoSottocartelle is checked, the row's
                         ' reference year is appended as a subfolder.
                         Dim DirAz As String = SetPercorso(TxtPathSentXML.Text, Cartella.Spedizione)
-                        DirAz &= IIf(ChkNoSottocartelle.Checked, GridFE1.SelectedRows(0).Cells("annoriferimento").Value & "\", "")
+                        DirAz &= IIf(ChkNoSottocartelle.Checked, "", GridFE1.SelectedRows(0).Cells("annoriferimento").Value & "\")
                         ' Clears every generation and sending field, so the document returns to
                         ' the state of not yet created.
                         Str_SQL = "UPDATE FAT_EL SET creatoXlm = '', inviatoXlm = '', nomefilexlm = '', esitoXlm = '', esitoZip = '', " &

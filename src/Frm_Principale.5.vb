@@ -127,10 +127,7 @@ Partial Public Class Frm_Principale
             ' tipo_file 0 selects logs of sent invoices and 1 selects logs of received ones,
             ' following the selected tab.
             LogFE.RowFilter = "ditta = " & CboAzienda.SelectedItem.Value.ToString & " AND tipo_file = " & IIf(TabControlMain.SelectedTab Is TabSpedizione, "0", "1")
-            DLogs = New DataView(LogFE.ToTable)
-
-            Grid.Rows.Clear()
-            If DV.Count > 0 Then Grid.Rows.Add(DV.Count)
+            DLogs = New DataView(LogFE.ToTable) With {.Sort = "ditta ASC, tipo_file ASC, id DESC"}
 
             If TabControlMain.SelectedTab Is TabSpedizione Then
                 GRows1 = DV
@@ -139,6 +136,10 @@ Partial Public Class Frm_Principale
                 GRows2 = DV
                 GLogs2 = DLogs
             End If
+
+            ' Le righe vengono aggiunte dopo la nuova vista, perché la griglia può già chiederne i valori
+            Grid.Rows.Clear()
+            If DV.Count > 0 Then Grid.Rows.Add(DV.Count)
             ' LogFE is a shared view, so its filter is cleared again once this tab's log rows have
             ' been copied.
             LogFE.RowFilter = ""

@@ -196,8 +196,8 @@ Public Class XMLTreeView
         Dim sectorsPerCluster, bytesPerSector As UInteger
         Dim temp As UInteger
 
-        Dim result As Integer = GetDiskFreeSpaceW(info.Directory.Root.FullName, sectorsPerCluster, bytesPerSector, temp, temp)
         Try
+            Dim result As Integer = GetDiskFreeSpaceW(info.Directory.Root.FullName, sectorsPerCluster, bytesPerSector, temp, temp)
             If result = 0 Then
                 Throw New Win32Exception()
             End If
