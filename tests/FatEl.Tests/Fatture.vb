@@ -216,7 +216,29 @@ Public Class Fatture
         End Using
     End Sub
 
+    <Fact>
+    Public Sub MostraIlFileInExplorer()
+        ' Mono starts a managed explorer.exe from the working folder, as in the run folder.
+        File.Copy(Path.Combine(Ambiente.Radice, "stubs/explorer/bin/Debug/net48/explorer.exe"), Path.Combine(Environment.CurrentDirectory, "explorer.exe"), True)
+        Using F As Frm_Principale = Apri(True)
+            Clicca(F.GridFE1, 18, Riga(F.GridFE1, 2))
+            Ambiente.Attendi(1500)
+            Dim Explorer As String = Directory.GetDirectories("/proc").FirstOrDefault(Function(P) Comando(P).Contains("explorer.exe /e, /select, ") AndAlso Comando(P).Contains("IT01234567890_00002.xml"))
+            Assert.NotNull(Explorer)
+            Process.GetProcessById(CInt(Path.GetFileName(Explorer))).Kill()
+            F.Close()
+        End Using
+    End Sub
+
     ' --- helpers ---
+
+    Private Shared Function Comando(Processo As String) As String
+        Try
+            Return File.ReadAllText(Processo & "/cmdline").Replace(ChrW(0), " ")
+        Catch
+            Return ""
+        End Try
+    End Function
 
     ''' <summary>Opens the main window on the sending (RD1) or receiving (RD2) tab of the first company.</summary>
     Private Shared Function Apri(Spedizione As Boolean) As Frm_Principale
