@@ -29,7 +29,7 @@ Partial Public Class Frm_Principale
                 Ctl.BringToFront()
             Next
             TabControlMain.SelectedTab = Pagina
-            ' Al primo accesso le tabelle vengono caricate come con i pulsanti di aggiornamento
+            ' Al primo accesso le tabelle vengono caricate come con i pulsanti di aggiornamento, poi si sceglie la prima azienda
             If HeaderFE Is Nothing Then
                 LogFE = CaricaDataView(TabelleFE.FAT_ELLOG, 0, 0, 0, Nothing, True)
                 HeaderFE = CaricaDataView(TabelleFE.FAT_EL, 0, 0, -1, Nothing, True)

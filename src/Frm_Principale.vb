@@ -83,7 +83,7 @@ Partial Public Class Frm_Principale
     Private HookMouse As Integer
     Private MouseButtonClick As Integer
     Private LeftMouseButton As Boolean
-    Private IDSelezionati As List(Of Integer)
+    Private IDSelezionati As New List(Of Integer)
     Private GrdTmp As DataGridView
     Private CtlTmp As Control
     Private TbcTmp As TabControl
