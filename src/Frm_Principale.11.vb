@@ -252,6 +252,8 @@ Partial Public Class Frm_Principale
 
                 ' The "?" in the Tag text is replaced by the row count.
                 Label10.Text = Label10.Tag.Replace("?", Convert.ToString(Vista.Count))
+                ' Le griglie leggono le righe da GRows1/GRows2, che vanno ricostruite dalla vista ricaricata
+                If Vista Is HeaderFE Then GRows1 = New DataView(Vista.ToTable) Else GRows2 = New DataView(Vista.ToTable)
                 LogFE.RowFilter = "ditta = " & CboAzienda.SelectedItem.Value.ToString & " AND tipo_file = " & IIf(TabControlMain.SelectedTab Is TabSpedizione, "0", "1")
 
                 Grid1.Rows.Clear()

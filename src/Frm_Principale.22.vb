@@ -10,8 +10,9 @@ Partial Public Class Frm_Principale
     Private Function CaricaFileRicevuti(Files As List(Of AttacchedFile), Optional Manuale As Boolean = False) As Integer
         Dim Percorso As String = SetPercorso(Me.TxtPathSentXML.Text, Cartella.Spedizione)
         Dim PercorsoRicezione As String = SetPercorso(Me.TxtPathReceivedFiles.Text, Cartella.Ricezione) '17/07
-        Dim myDV As DataView = HeaderFE
-        Dim myDVDettaglio As DataView = DocumentiFE
+        ' Viste proprie sulle stesse tabelle: l'ordinamento per nome file non tocca quello di HeaderFE e DocumentiFE
+        Dim myDV As DataView = If(HeaderFE Is Nothing, Nothing, New DataView(HeaderFE.Table))
+        Dim myDVDettaglio As DataView = If(DocumentiFE Is Nothing, Nothing, New DataView(DocumentiFE.Table))
         Dim xmlParse As New Classe_FatturaXML
         Dim SQL As String = ""
         Dim Par As New Classe_SQL.Parametro

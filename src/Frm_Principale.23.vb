@@ -147,7 +147,7 @@ Partial Public Class Frm_Principale
                         ' IDOper and StrRecord grow together, one entry per processed ID, so the
                         ' loop after sending can pair them by the same Split index.
                         IDOper &= IIf(IDOper.Trim <> "", ", ", "") & IDS.ToString ' Aggiunge l'ID DELL'OPERAZIONE DA AGGIORNARE
-                        StrRecord &= IIf(StrRecord.Trim <> "", ", ", "") & Convert.ToString(Dwr.Length)
+                        StrRecord &= IIf(StrRecord.Trim <> "", ", ", "") & Convert.ToString(Dwr.Length + 1)
                         If ChkInviaXML.Checked Then DwLogDR = ", 'INOLTRO_OK', " & "'File " & Replace(Row.Cells("nomefilexlm").Value & "", "'", "''") & " caricato correttamente'"
                         If ChkInviaXML.Checked And Caricato Then Debug.LOG("File " & Row.Cells("nomefilexlm").Value & " caricato correttamente")
                         If ChkInviaPDF.Checked And PdfOK Then Debug.LOG("File PDF abbinato al file XML caricato correttamente")

@@ -127,7 +127,7 @@ Partial Public Class Frm_Principale
             ' tipo_file 0 selects logs of sent invoices and 1 selects logs of received ones,
             ' following the selected tab.
             LogFE.RowFilter = "ditta = " & CboAzienda.SelectedItem.Value.ToString & " AND tipo_file = " & IIf(TabControlMain.SelectedTab Is TabSpedizione, "0", "1")
-            DLogs = New DataView(LogFE.ToTable)
+            DLogs = New DataView(LogFE.ToTable) With {.Sort = "ditta ASC, tipo_file ASC, id DESC"}
 
             Grid.Rows.Clear()
             If DV.Count > 0 Then Grid.Rows.Add(DV.Count)

@@ -167,10 +167,11 @@ ChkInviaAMittente.Validated, TxtReceivePort.Validated, TxtReceiveHost.Validated,
                 Dim Email As New Classe_Email
                 SfondoBloccato(Me, True, 500, "Invio email di prova in corso ...")
                 Debug.LOG("Invio email di prova")
-                ' The result of SendEmail goes through Convert.ToBoolean. True marks the settings
-                ' verified; False or an exception marks them unverified.
+                ' The first word of the result of SendEmail ("True" or "False - Errore: ...") goes
+                ' through Convert.ToBoolean. True marks the settings verified; False or an
+                ' exception marks them unverified.
                 If Convert.ToBoolean(Email.SendEmail(Tipo, TxtSMTPHost.Text, TxtSMTPPort.Text, TxtPECAccount.Text, TxtPECPassword.Text,
-               ChkSSL.Checked, MailFormat.HTML, TxtEmailMittente.Text, New List(Of String)({TxtEmailProva.Text}), "Prova email", "Invio email di prova dall'indirizzo " & TxtEmailMittente.Text.Trim, Nothing)) Then
+               ChkSSL.Checked, MailFormat.HTML, TxtEmailMittente.Text, New List(Of String)({TxtEmailProva.Text}), "Prova email", "Invio email di prova dall'indirizzo " & TxtEmailMittente.Text.Trim, Nothing).Split(" ")(0)) Then
                     Debug.LOG("Invio mail di prova completato con successo")
                     SfondoBloccato(Me, True, 1000, "Invio completato")
                     SalvaParametro(14, True.ToString)

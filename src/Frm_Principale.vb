@@ -89,7 +89,7 @@ Partial Public Class Frm_Principale
     Private TbcTmp As TabControl
     Private LblTmp As Label
     Private DVTmp As DataView
-    Private MWR As MouseWheelRedirector
+    Private MWR As New MouseWheelRedirector
 
     ''' <summary>
     ''' This is the hook type passed to SetWindowsHookEx. WH_MOUSE sees mouse messages retrieved by

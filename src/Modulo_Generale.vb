@@ -729,7 +729,7 @@ Module Modulo_Generale
         End Try
     End Function
 
-    Friend Function CaricaDataView(ByVal DatiTabella As TabelleFE, ByVal IDAzienda As Integer, ByVal IDs() As String) As DataView
+    Public Function CaricaDataView(ByVal DatiTabella As TabelleFE, ByVal IDAzienda As Integer, ByVal IDs() As String) As DataView
         Dim sql As String = "SELECT * FROM " & DatiTabella.ToString()
         Dim DT As New DataTable, Ditta As String = IIf(IDAzienda = 0, "", "ditta = " & IDAzienda.ToString())
         Dim NomiParametri(IDs.Length - 1) As String

@@ -1,5 +1,5 @@
 #!/bin/bash
-# Sample PEC provider for FatEl: Debian's postfix (SMTP 127.0.0.1:2525, AUTH PLAIN/LOGIN in clear, no
+# Sample PEC provider for FatEl: Debian's postfix (SMTP 127.0.0.1:2525 and :25, AUTH PLAIN/LOGIN in clear, no
 # STARTTLS) and dovecot (IMAP 127.0.0.1:1143, POP3 127.0.0.1:1110, no SSL) on private configs, with the
 # mailboxes listed in ./users stored as Maildirs under the state folder.
 # Usage: start.sh [start|stop|status] [STATE]   (STATE default: $FATEL_MAIL_STATE or /tmp/fatel-mail)
@@ -51,7 +51,7 @@ if dovecot_up; then dovecot -c "$STATE/run/dovecot.conf" reload; else dovecot -c
 if postfix_up; then postfix -c "$STATE/postfix" reload; else postfix -c "$STATE/postfix" start; fi
 
 # Wait until the three ports answer.
-for PORT in 2525 1143 1110; do
+for PORT in 2525 25 1143 1110; do
     for i in $(seq 50); do
         (exec 3<>/dev/tcp/127.0.0.1/$PORT) 2>/dev/null && break
         sleep 0.2
@@ -59,7 +59,7 @@ for PORT in 2525 1143 1110; do
     (exec 3<>/dev/tcp/127.0.0.1/$PORT) 2>/dev/null || { echo "port $PORT not answering, see $STATE/log" >&2; exit 1; }
 done
 
-echo "SMTP 127.0.0.1:2525, IMAP 127.0.0.1:1143, POP3 127.0.0.1:1110; logs in $STATE/log"
+echo "SMTP 127.0.0.1:2525 and :25, IMAP 127.0.0.1:1143, POP3 127.0.0.1:1110; logs in $STATE/log"
 grep -v '^#' "$HERE/users" | while read -r ADDR PASS; do
     [ -n "$ADDR" ] || continue
     ADDR=${ADDR,,}
