@@ -271,7 +271,7 @@ Public Class Posta
             Dim Inoltro As MimeMessage = Messaggi("studio@pec.studio.test").Single(Function(M) M.Subject = "Fatture di novembre")
             Assert.Equal("XML_Documenti.zip", Inoltro.Attachments.Single.ContentType.Name)
             Assert.Equal({"IT01234567890_00001.xml"}, NomiNelloZip(Inoltro.Attachments.Single))
-            Assert.Equal("1", Ambiente.Valore("SELECT COUNT(*) FROM FAT_ELLOG WHERE ditta = 1 AND id = 1 AND tipo_oper = 'INOLTRO_OK' AND [log] LIKE '%XML_Documenti.zip inviato correttamente'"))
+            Assert.Equal("1", Ambiente.Valore("SELECT COUNT(*) FROM FAT_ELLOG WHERE ditta = 1 AND id = 1 AND id_oper = 2 AND tipo_oper = 'INOLTRO_OK' AND [log] LIKE '%XML_Documenti.zip inviato correttamente'"))
             F.Close()
         End Using
     End Sub
