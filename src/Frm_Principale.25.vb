@@ -104,7 +104,9 @@ Partial Public Class Frm_Principale
             Dim W As Integer = GridFE1.Columns(e.ColumnIndex).Width - 6
             Dim H As Integer = GridFE1.Rows(e.RowIndex).Height - 6
             If GridFE1(4, e.RowIndex).Tag Is Nothing Then
-                Dim Esito As String = Riga("esito")
+                ' Same flags as the esito column of the query, from the fields that generation and sending update
+                Dim Flag = Function(Campo As String) IIf(Riga(Campo).Trim = "" OrElse Riga(Campo).Trim = "0", "0", "1")
+                Dim Esito As String = Flag("creatoXlm") & Flag("inviatoXlm") & Flag("esitoXlm") & IIf(Riga("percheesitoerr").Trim = "", "0", "1")
                 Dim Stato As Byte
                 Select Case True
                     Case Esito.StartsWith("0")

@@ -96,6 +96,10 @@ Public Class Fatture
             Assert.Equal("2", Ambiente.Valore("SELECT COUNT(*) FROM FAT_ELLOG WHERE ditta = 2 AND id = 8"))
             Assert.Equal("2", Ambiente.Valore("SELECT COUNT(*) FROM FAT_ELLOG WHERE ditta = 2 AND id = 9"))
             Assert.Equal(Progressivo + 1, Val(Ambiente.Valore("SELECT valore FROM FAT_ELPARAP WHERE id = 15")))
+            ' Back on the company after another one, the rows keep the state of what was generated.
+            F.CboAzienda.SelectedIndex = 0
+            F.CboAzienda.SelectedIndex = 1
+            Assert.Equal(3, CInt(F.GridFE1(4, Riga(F.GridFE1, 7)).Tag))
             F.Close()
         End Using
     End Sub
