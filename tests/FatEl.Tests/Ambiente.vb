@@ -85,26 +85,25 @@ Public Class Ambiente
         Loop
     End Sub
 
+    ''' <summary>Adds the notices the form's overlay shows now (SfondoBloccato) to the list.</summary>
+    Public Shared Sub LeggiAvvisi(F As Form, Avvisi As List(Of String))
+        For Each Pannello As Control In F.Controls.Find("PB", True)
+            For Each Etichetta As Control In Pannello.Controls
+                If Not Avvisi.Contains(Etichetta.Text) Then Avvisi.Add(Etichetta.Text)
+            Next
+        Next
+    End Sub
+
     ''' <summary>Waits until the form closes by itself and returns the notices it shows as it closes.</summary>
     Public Shared Function AttendiChiusura(F As Form, Millisecondi As Integer) As List(Of String)
         Dim Avvisi As New List(Of String), Chiusa As Boolean = False
         AddHandler F.FormClosing, Sub()
-                                      For Each Pannello As Control In F.Controls.Find("PB", True)
-                                          For Each Etichetta As Control In Pannello.Controls
-                                              Avvisi.Add(Etichetta.Text)
-                                          Next
-                                      Next
+                                      LeggiAvvisi(F, Avvisi)
                                       Chiusa = True
                                   End Sub
         ' The form shows its notices inside its own timer handlers, so a timer reads them meanwhile.
         Dim Lettura As New Timer With {.Interval = 100}
-        AddHandler Lettura.Tick, Sub()
-                                     For Each Pannello As Control In F.Controls.Find("PB", True)
-                                         For Each Etichetta As Control In Pannello.Controls
-                                             If Not Avvisi.Contains(Etichetta.Text) Then Avvisi.Add(Etichetta.Text)
-                                         Next
-                                     Next
-                                 End Sub
+        AddHandler Lettura.Tick, Sub() LeggiAvvisi(F, Avvisi)
         Lettura.Start()
         Dim Fine As Date = Now.AddMilliseconds(Millisecondi)
         Do While Now < Fine AndAlso Not Chiusa

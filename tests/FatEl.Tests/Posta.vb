@@ -299,13 +299,7 @@ Public Class Posta
             F.TxtEmailProva.Text = "studio@pec.studio.test"
             Dim Avvisi As New List(Of String)
             Dim Lettura As New Timer With {.Interval = 50}
-            AddHandler Lettura.Tick, Sub()
-                                         For Each Pannello As Control In F.Controls.Find("PB", True)
-                                             For Each Etichetta As Control In Pannello.Controls
-                                                 Avvisi.Add(Etichetta.Text)
-                                             Next
-                                         Next
-                                     End Sub
+            AddHandler Lettura.Tick, Sub() Ambiente.LeggiAvvisi(F, Avvisi)
             Lettura.Start()
             F.CmdTestMail.PerformClick()
             Lettura.Dispose()
