@@ -3,7 +3,7 @@
 # starts the program or the tests (see README.md).
 #   ./run.sh start [FatEl arguments]   build, start the servers, run FatEl (under xvfb-run without a display)
 #   ./run.sh test                      build, start the servers, run the tests
-#   ./run.sh servers | stop            start / stop the SQL Server, mail and SdI stand-ins
+#   ./run.sh servers | stop            start / stop the SQL Server, mail, printer and SdI stand-ins
 set -e
 ROOT=$(cd "$(dirname "$0")" && pwd)
 RUN="$ROOT/src/bin/Debug/net48"
@@ -26,10 +26,18 @@ servers() {
         echo $! > "$STATE/sqlserver.pid"
         for i in $(seq 100); do (exec 3<>/dev/tcp/127.0.0.1/$SQLPORT) 2>/dev/null && break; sleep 0.2; done
     fi
+    # Printer: CUPS with cups-pdf as the default queue PDF (the printed file lands in ~/PDF of the user).
+    if ! LC_ALL=C lpstat -r 2>/dev/null | grep -q "is running"; then
+        nohup cupsd -f > "$STATE/cupsd.log" 2>&1 &
+        echo $! > "$STATE/cupsd.pid"
+        for i in $(seq 50); do LC_ALL=C lpstat -r 2>/dev/null | grep -q "is running" && break; sleep 0.2; done
+    fi
+    lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -E -v cups-pdf:/ -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null
+    lpadmin -d PDF
 }
 
 stop() {
-    for P in sdi sqlserver; do
+    for P in sdi sqlserver cupsd; do
         [ -f "$STATE/$P.pid" ] && kill "$(cat "$STATE/$P.pid")" 2>/dev/null || true
         rm -f "$STATE/$P.pid"
     done

@@ -206,9 +206,10 @@ Public Class Classe_Automatismi
 
             Debug.LOG(IIf(Tmp_Doc.Length > 1, "Generazione dei documenti " & Join(Tmp_Doc, ",") & " da generare o con validazione precedente errata", "Generazione del documento con ID = " & Documenti(0).Doc) & " per l'azienda " & DatiContribuente("Denominazione_tras").Trim)
             If Documenti.Length = 1 AndAlso Val(Documenti(0).Doc) = 0 Then
-                TabFatEl.Sort = "ditta ASC, creatoXlm ASC, inviatoXlm ASC, percheesitoerr ASC"
-                Dim AffattRows1 As DataRowView() = TabFatEl.FindRows({IDAzienda, "1", "", ""})
-                Dim AffattRows2 As DataRowView() = TabFatEl.FindRows({IDAzienda, "1", "0", ""})
+                ' Unsent documents never generated ('') or whose validation failed ('0')
+                TabFatEl.Sort = "ditta ASC, creatoXlm ASC, inviatoXlm ASC"
+                Dim AffattRows1 As DataRowView() = TabFatEl.FindRows({IDAzienda, "", ""})
+                Dim AffattRows2 As DataRowView() = TabFatEl.FindRows({IDAzienda, "0", ""})
                 Dim AffattRows(AffattRows1.Length + AffattRows2.Length - 1) As DataRowView
                 ReDim Documenti(AffattRows1.Length + AffattRows2.Length - 1)
                 TabFatEl.Sort = "ditta ASC, id DESC"
@@ -245,8 +246,9 @@ Public Class Classe_Automatismi
                         Progressivo = Prog
                     End If
                     If GestioneSottoCartelle Then
+                        TmpArchivioInvio = SetPercorso(PathArchivioInvio, Cartella.Spedizione)
                         If Not IO.Directory.Exists(TmpArchivioInvio & FatturaEL.Item("annoriferimento").Trim) Then IO.Directory.CreateDirectory(TmpArchivioInvio & FatturaEL.Item("annoriferimento").Trim)
-                        TmpArchivioInvio &= IIf(TmpArchivioInvio.IndexOf(FatturaEL.Item("annoriferimento").Trim & "\") < 0, FatturaEL.Item("annoriferimento").Trim & "\", "")
+                        TmpArchivioInvio &= FatturaEL.Item("annoriferimento").Trim & "\"
                     End If
                     XmlFile = TmpArchivioInvio & IIf(FatturaEL.Item("IdPaese").Trim = "", DatiContribuente("IdPaese_tras").Trim, FatturaEL.Item("IdPaese").Trim) & IIf(CodFiscTrasm.Trim = "", FatturaEL.Item("IdCodicetrasmittente").Trim, CodFiscTrasm.Trim) & "_" & FatturaXML.Base36Encode(Progressivo) & ".xml" ' Componento il percorso ed il nome del file
                     Mode = IIf(FatturaEL.Item("percheesitoerr").Trim <> "" And Val(FatturaEL.Item("creatoXlm").Trim) = 0, "-", "") ' modalità comando

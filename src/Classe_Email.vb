@@ -346,9 +346,8 @@ Public Class Classe_Email
                             If Filter.Count = 1 Then QueryBox = SearchQuery.All.And(SearchQuery.SentOn(CDate(Filter(0)).ToString("dd-MMM-yyyy", FormatoData)))
                             If Filter.Count = 2 Then
                                 Dim DataMin As Date = CDate(Filter(0)).ToString("dd-MMM-yyyy", FormatoData), DataMax As Date = CDate(Filter(1)).ToString("dd-MMM-yyyy", FormatoData)
-                                ' IMAP SENTSINCE includes its date but SENTBEFORE excludes it.
-                                ' Messages sent on the DataMax day are therefore not matched here.
-                                QueryBox = SearchQuery.All.And(SearchQuery.SentSince(DataMin)).And(SearchQuery.SentBefore(DataMax))
+                                ' IMAP SENTBEFORE excludes its date, so the day after DataMax ends the period.
+                                QueryBox = SearchQuery.All.And(SearchQuery.SentSince(DataMin)).And(SearchQuery.SentBefore(DataMax.AddDays(1)))
                             End If
                             Dim imapUIDs As IList(Of UniqueId) = ImapClient.Inbox.Search(UniqueIdRange, QueryBox)
                             Dim FilterFroms As String() = FilterFrom.Split(";")

@@ -7,6 +7,7 @@ Public Class Classe_Inoltro
     Private ProgrammaNativo As Modulo_Generale.NomeProgramma
     Private GiorniLimiteLogs As Integer = 0
     Private PathArchivioInvio As String = ""
+    Private GestioneSottoCartelle As Boolean = True
     Private ZipFile As Boolean = False
     Private ZipUnico As Boolean = False
     Private UseSSL As Boolean = False
@@ -68,6 +69,7 @@ Public Class Classe_Inoltro
                     Case Else
                         PathArchivioInvio = IniFile.IniRead("Generazione file XML", "Percorso alternativo di archiviazione", "", False)
                 End Select
+                GestioneSottoCartelle = Convert.ToBoolean(IniFile.IniRead("Generazione file XML", "Organizzazione in cartelle", "True", False))
                 ' Convert.ToBoolean throws on an empty string, so a missing key here makes
                 ' Connessione return False.
                 ZipFile = Convert.ToBoolean(IniFile.IniRead("Generazione file XML", "Zippare ogni file XML separatamente", "", False))
@@ -104,6 +106,7 @@ Public Class Classe_Inoltro
                     Case Else
                         PathArchivioInvio = CStr(LeggiParametro(5, False))
                 End Select
+                GestioneSottoCartelle = Convert.ToBoolean(LeggiParametro(19, False))
                 ZipFile = Convert.ToBoolean(LeggiParametro(12, False))
                 ZipUnico = Convert.ToBoolean(LeggiParametro(13, False))
 
@@ -176,7 +179,7 @@ Public Class Classe_Inoltro
                 ' Mode 1 attaches the XML, 2 the PDF, and 3 both. Values above 3 attach only the
                 ' PDF, and 0 or less attaches nothing.
                 If Val(Email(4)) = 1 Or Val(Email(4)) = 3 Then
-                    Allegati.Add(New System.Net.Mail.Attachment(SetPercorso(PathArchivioInvio, Cartella.Spedizione) & "\" & DB("nomefilexlm")))
+                    Allegati.Add(New System.Net.Mail.Attachment(SetPercorso(PathArchivioInvio, Cartella.Spedizione) & IIf(GestioneSottoCartelle, DB("annoriferimento").Trim & "\", "") & DB("nomefilexlm")))
                 End If
                 If Val(Email(4)) > 1 Then
                     ' GetFiles throws if the year folder is missing, which ends in a False return.

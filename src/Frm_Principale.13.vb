@@ -26,10 +26,10 @@ Partial Public Class Frm_Principale
         Try
             Select Case e.ColumnIndex
                 Case 0 'sel
-                    ' The sel cell's Tag holds 0 for unchecked and 1 for checked; it starts at 0
-                    ' the first time the cell is shown.
+                    ' The sel cell's Tag holds 0 for unchecked and 1 for checked; the first time the
+                    ' cell is shown it is ticked if its id is among the selected ones.
                     If GridFE2(e.ColumnIndex, e.RowIndex).Tag Is Nothing Then
-                        GridFE2(e.ColumnIndex, e.RowIndex).Tag = 0
+                        GridFE2(e.ColumnIndex, e.RowIndex).Tag = IIf(IDSelezionati.Contains(GRows2(e.RowIndex)("id")), 1, 0)
                     End If
                     Dim Dimg As Image = IIf(GridFE2(e.ColumnIndex, e.RowIndex).Tag = 0, My.Resources.uncheck2, My.Resources.check2)
                     e.Value = ResizeImage(Dimg, GridFE2.Columns(0).Width - 10, GridFE2.Rows(e.RowIndex).Height - 7, False)

@@ -167,7 +167,7 @@ Partial Public Class Frm_Principale
                                         SfondoBloccato(Me, True, 1000, "Il File XML non è stato generato")
                                     End If
 
-                                ElseIf GridFE1.Rows(e.RowIndex).Cells("BtnEsito").Tag = 2 AndAlso objFile.GetLength(0) > 0 Then
+                                ElseIf (GridFE1.Rows(e.RowIndex).Cells("BtnEsito").Tag = 2 Or GridFE1.Rows(e.RowIndex).Cells("BtnEsito").Tag = 5) AndAlso objFile.GetLength(0) > 0 Then
                                     'Visualizzazione ad albero del file XML con gli errori ricevuti
                                     Dim Aheigth As Integer = TabSpedizione.Height
                                     Dim Awidth As Integer = TabSpedizione.Width - 2

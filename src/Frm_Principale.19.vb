@@ -59,12 +59,12 @@ Partial Public Class Frm_Principale
                     Dim Larghezza As Integer = GridFE1.Columns(4).Width - 20
                     Dim AltezzaRiga As Integer = GridFE1.RowTemplate.Height
                     If Not ChkNoSottocartelle.Checked Then
+                        PathSpedizione = SetPercorso(TxtPathSentXML.Text, Cartella.Spedizione)
                         If Not Directory.Exists(PathSpedizione & R("annoriferimento").Trim) Then
                             Directory.CreateDirectory(PathSpedizione & R("annoriferimento").Trim)
                         End If
-                        ' PathSpedizione carries over between documents, so this check stops the
-                        ' same year folder from being added twice.
-                        PathSpedizione &= IIf(PathSpedizione.IndexOf(R("annoriferimento").Trim & "\") < 0, R("annoriferimento").Trim & "\", "")
+                        ' Each document goes in the base folder plus its own year.
+                        PathSpedizione &= R("annoriferimento").Trim & "\"
                     End If
                     ' The form stays locked until the end of the run or until the Catch.
                     SfondoBloccato(Me, True, 300, "Generazione del file XML in corso ...") ' Blocco la maschera fino al salvataggio del file

@@ -119,6 +119,7 @@ Partial Public Class Frm_Principale
                         Application.DoEvents()
 
                         FilePath = PathFile & SottoCartelle & NewNomeFile
+                        fr("nomefilexlm") = NewNomeFile
 
                         FatturaXML = Nothing
                         XMLDoc = Nothing
@@ -316,7 +317,7 @@ Partial Public Class Frm_Principale
                                 ' format as the grid and header values below.
                                 Sql = "UPDATE FAT_EL SET inviatoXlm = '1', percheesitoerr = '', esitoXlm = '', dataeorainvioxlm = '" &
                                     Now.ToString("dd/MM/yyyy HH:mm") &
-                                    "', modalitadiinvio = 'Trasmissione tramite PEC', " & FileInviatiPerPEC &
+                                    "', modalitadiinvio = 'Trasmissione tramite PEC', nomefilexlm = '" & HeaderFE(IndiceOF).Item("nomefilexlm").Trim.Replace("'", "''") & "', " & FileInviatiPerPEC &
                                     "nomedelfilezip = '" & IIf(ChkZipUnico.Checked, FileZipUnico, FileZip(Y)).Substring(FileZip(Y).LastIndexOf("\") + 1).Replace("'", "''") &
                                     "', log_invio = @File WHERE ditta = " & Ditta.ToString & " AND id = " & IDs(X).ToString
                                 If ChkZipFile.Checked Then
@@ -332,6 +333,7 @@ Partial Public Class Frm_Principale
                                 Row.Cells("BtnEsito").Tag = 4
 
                                 GRows1(Row.Index).Item("inviatoXlm") = "1"
+                                GRows1(Row.Index).Item("nomefilexlm") = HeaderFE(IndiceOF).Item("nomefilexlm")
                                 GRows1(Row.Index).Item("percheesitoerr") = ""
                                 GRows1(Row.Index).Item("esitoXlm") = ""
                                 GRows1(Row.Index).Item("dataeorainvioxlm") = Now.ToString("dd/MM/yyyy HH:mm").ToString

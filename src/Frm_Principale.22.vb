@@ -56,7 +56,7 @@ Partial Public Class Frm_Principale
                 Else
                     If Estensione.ToLower = "p7m" Then
                         Dim NomeFileOriginale As String = Files(IndFile).FileInfo(0).FullName.Trim()
-                        If PercorsoRicezione <> Files(IndFile).FileInfo(0).DirectoryName & "\" Then
+                        If Path.GetFullPath(PercorsoRicezione) <> Path.GetFullPath(Files(IndFile).FileInfo(0).DirectoryName & "\") Then
                             If IO.File.Exists(PercorsoRicezione & NomeFileMetadato) Then IO.File.Delete(PercorsoRicezione & NomeFileMetadato)
                             IO.File.Move(Files(IndFile).FileInfo(0).FullName, PercorsoRicezione & NomeFileMetadato)
                             If IO.File.Exists(NomeFileOriginale.Substring(0, NomeFileOriginale.LastIndexOf("."))) Then
@@ -80,7 +80,7 @@ Partial Public Class Frm_Principale
                         If tmpP7M IsNot Nothing Then tmpP7M = tmpP7M.ToLowerInvariant().Replace(".p7m", "")
                         NomeFileMetadato = NomeFileMetadato.Replace(".p7m", "")
                     Else
-                        If PercorsoRicezione <> Files(IndFile).FileInfo(0).DirectoryName & "\" Then
+                        If Path.GetFullPath(PercorsoRicezione) <> Path.GetFullPath(Files(IndFile).FileInfo(0).DirectoryName & "\") Then
                             If IO.File.Exists(PercorsoRicezione & NomeFileMetadato) Then IO.File.Delete(PercorsoRicezione & NomeFileMetadato)
                             IO.File.Move(Files(IndFile).FileInfo(0).FullName, PercorsoRicezione & NomeFileMetadato)
                             tmpP7M = Nothing
@@ -273,9 +273,9 @@ Partial Public Class Frm_Principale
                                                     Dim Xml As New XmlDocument
                                                     Dim msg As String = ""
                                                     Xml.Load(PercorsoRicezione & NomeFileMetadato)
-                                                    Dim list As XmlNodeList = Xml.SelectNodes("//ListaErrori")
+                                                    Dim list As XmlNodeList = Xml.SelectNodes("//ListaErrori/Errore")
                                                     For Each Nodo As XmlNode In list
-                                                        msg = msg & "Errore " & Nodo.SelectSingleNode("//Errore/Codice").InnerText.Trim & " " & Nodo.SelectSingleNode("//Errore/Descrizione").InnerText.Trim & "; Suggerimento: " & Nodo.SelectSingleNode("//Errore/Suggerimento").InnerText.Trim & Environment.NewLine
+                                                        msg = msg & "Errore " & Nodo.SelectSingleNode("Codice").InnerText.Trim & " " & Nodo.SelectSingleNode("Descrizione").InnerText.Trim & "; Suggerimento: " & Nodo.SelectSingleNode("Suggerimento").InnerText.Trim & Environment.NewLine
                                                     Next
                                                     NewLOG(Me.LsvLOGS, New LogEventArgs("Ricezione della notifica di scarto per il documento """ & nomeFileFatturaPA & """:" & Environment.NewLine & "vedere dettagli dell'errore dalla colonna Esito della tabella"))
                                                     infoEsito = "Esito con errori" & Environment.NewLine & "Notifica di scarto: " & Environment.NewLine & msg

@@ -126,7 +126,7 @@ Partial Public Class Frm_Principale
             End If
             Select Case e.ColumnIndex
                 Case 0 'sel
-                    If Cella.Tag Is Nothing Then Cella.Tag = 0
+                    If Cella.Tag Is Nothing Then Cella.Tag = IIf(IDSelezionati.Contains(Riga("id")), 1, 0)
                     e.Value = ResizeImage(IIf(Cella.Tag = 0, My.Resources.uncheck2, My.Resources.check2), GridFE1.Columns(0).Width - 10, H - 1, False)
                 Case 1 'Generazione
                     e.Value = ResizeImage(My.Resources.xml, W, H, False)
@@ -204,7 +204,8 @@ Partial Public Class Frm_Principale
                 DocumentiFE = Nuova
                 GRows2 = Righe
             End If
-            SetRowsGrid(Grid, Righe.Count - Grid.RowCount)
+            ' The rows to add are counted on the form's thread, after any reset of the grid that ran meanwhile
+            Invoke(Sub() SetRowsGrid(Grid, Righe.Count - Grid.RowCount))
             SetTextLabel(Label10, GetTagControl(Label10).Replace("?", Convert.ToString(Righe.Count)))
             Return Nuova.Count - Caricate = RecordIniziali
         End SyncLock

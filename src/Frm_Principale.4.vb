@@ -282,6 +282,8 @@ Partial Public Class Frm_Principale
         ' The form closes when exit confirmation is off or the user answers Yes; otherwise the
         ' close is cancelled.
         If Not ChkProgExit.Checked Or (ChkProgExit.Checked AndAlso Modulo_Generale.MessageBox("Uscire dal programma?", Me, 0, MsgBoxStyle.Question, MsgBoxStyle.YesNo, 2, "Attenzione") = DialogResult.Yes) Then
+            ' A child control that failed its validation must not keep the form open.
+            e.Cancel = False
             ' The Archivio_XSL folder must exist under the startup path, since Directory.GetFiles
             ' throws otherwise and nothing here catches it.
             Dim Files() As String = Directory.GetFiles(Application.StartupPath & "\Archivio_XSL\")

@@ -188,6 +188,7 @@ Partial Public Class Frm_Principale
 
                     ' Each Tag holds its caption with "?" as the placeholder for the number.
                     Label6.Text = Label6.Tag.Replace("?", "0")
+                    IDSelezionati.Clear()
 
                     ChkTipoDoc1.Focus()
 
@@ -234,6 +235,7 @@ Partial Public Class Frm_Principale
                     CmdCancellaFiltri.BackColor = Color.DarkGray
 
                     Label6.Text = Label6.Tag.Replace("?", "0")
+                    IDSelezionati.Clear()
 
                     LsvFornitori.Focus()
 

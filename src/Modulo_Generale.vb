@@ -936,7 +936,13 @@ Module Modulo_Generale
         '--- create Icon ---
         _Tmp = Marshal.AllocHGlobal(Marshal.SizeOf(_Info))
         Marshal.StructureToPtr(_Info, _Tmp, True)
-        _Ptr = CreateIconIndirect(_Tmp)
+        Try
+            _Ptr = CreateIconIndirect(_Tmp)
+        Catch ex As Exception
+            ' Without user32 (e.g. under Mono) no custom cursor can be made: a standard one stands in.
+            Marshal.FreeHGlobal(_Tmp)
+            Return Cursors.Hand
+        End Try
         '--- release ---
         If (_Tmp <> IntPtr.Zero) Then DestroyIcon(_Tmp)
         _Tmp = New IntPtr

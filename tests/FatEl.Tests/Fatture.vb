@@ -87,9 +87,10 @@ Public Class Fatture
             Ambiente.Attendi(1000)
             F.CmdTutti.PerformClick()
             F.CmdGeneraXML.PerformClick()
-            ' 7 takes the next number, 8 is generated again under its own, 9 (sent) is left alone.
+            ' 7 takes the next number, 8 is generated again under its own, 9 (sent) is left alone; each in the year folder.
             Dim Nome As String = "IT09876543210_" & New Classe_FatturaXML().Base36Encode(Progressivo) & ".xml"
             Assert.True(File.Exists(Path.Combine(Invio, Nome)))
+            Assert.Empty(Directory.GetDirectories(Invio))
             File.Delete(Path.Combine(Invio, Nome))
             Assert.Equal(Nome, Ambiente.Valore("SELECT nomefilexlm FROM FAT_EL WHERE ditta = 2 AND id = 7"))
             Assert.Equal("IT09876543210_00003.xml", Ambiente.Valore("SELECT nomefilexlm FROM FAT_EL WHERE ditta = 2 AND id = 8"))
@@ -249,17 +250,19 @@ Public Class Fatture
         Dim F As New Frm_Principale
         F.Show()
         Ambiente.Attendi(3000)
+        ' Month threshold off: the sample invoices are from late 2026
+        Ambiente.Evento(F.CmdSoglia, "OnClick", EventArgs.Empty)
         If Spedizione Then F.RD1.Checked = True Else F.RD2.Checked = True
         Ambiente.Attendi(1500)
         Return F
     End Function
 
-    Private Shared Function Riga(Grid As DataGridView, Id As Integer) As Integer
+    Friend Shared Function Riga(Grid As DataGridView, Id As Integer) As Integer
         Return Grid.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells("id").Value) = Id).Index
     End Function
 
     ''' <summary>A mouse click on a grid cell, as the grid receives it.</summary>
-    Private Shared Sub Clicca(Grid As DataGridView, Colonna As Integer, RigaGrid As Integer, Optional Pulsante As MouseButtons = MouseButtons.Left)
+    Friend Shared Sub Clicca(Grid As DataGridView, Colonna As Integer, RigaGrid As Integer, Optional Pulsante As MouseButtons = MouseButtons.Left)
         Dim Cella As Rectangle = Grid.GetCellDisplayRectangle(Colonna, RigaGrid, False)
         Dim Mouse As New MouseEventArgs(Pulsante, 1, Cella.X + Cella.Width \ 2, Cella.Y + Cella.Height \ 2, 0)
         For Each Evento As String In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
@@ -269,7 +272,7 @@ Public Class Fatture
     End Sub
 
     ''' <summary>Answers, in turn, the next modal windows that open (message box, password, file dialog, viewer).</summary>
-    Private Shared Sub Rispondi(ParamArray Risposte As Action(Of Form)())
+    Friend Shared Sub Rispondi(ParamArray Risposte As Action(Of Form)())
         Dim Coda As New Queue(Of Action(Of Form))(Risposte), Ultima As Form = Nothing
         Dim T As New Timer With {.Interval = 300}
         AddHandler T.Tick, Sub()
@@ -313,5 +316,27 @@ Public Class Fatture
         Cms.AddSigner(Chiavi.Private, Certificato.Generate(New Asn1SignatureFactory("SHA256WITHRSA", Chiavi.Private)), CmsSignedGenerator.DigestSha256)
         Return Cms.Generate(New CmsProcessableByteArray(Dati), True).GetEncoded()
     End Function
+
+End Class
+
+''' <summary>GENERA ALL of the command line, on a database of its own.</summary>
+Public Class GeneraTutto
+    Implements IClassFixture(Of Ambiente)
+
+    <Fact>
+    Public Sub GeneraIDocumentiDaGenerareOgnunoNellaCartellaDelSuoAnno()
+        Dim Invio As String = Path.Combine(Ambiente.CartellaTest, "Archivio_Invio")
+        If Directory.Exists(Invio) Then Directory.Delete(Invio, True)
+        Ambiente.Esegui("GENERA", "AZI1", "ALL")
+        ' 3, 4 and 6 are generated (5 fails its validation); 1, generated before, is left alone.
+        For Each Id As Integer In {3, 4, 6}
+            Assert.Equal("1", Ambiente.Valore("SELECT creatoXlm FROM FAT_EL WHERE ditta = 1 AND id = " & Id))
+        Next
+        Assert.Equal("GENERA_ERR", Ambiente.Valore("SELECT tipo_oper FROM FAT_ELLOG WHERE ditta = 1 AND id = 5"))
+        Assert.Equal("1", Ambiente.Valore("SELECT COUNT(*) FROM FAT_ELLOG WHERE ditta = 1 AND id = 1"))
+        Assert.True(File.Exists(Path.Combine(Invio, "2025", Ambiente.Valore("SELECT nomefilexlm FROM FAT_EL WHERE ditta = 1 AND id = 6"))))
+        Assert.True(File.Exists(Path.Combine(Invio, "2026", Ambiente.Valore("SELECT nomefilexlm FROM FAT_EL WHERE ditta = 1 AND id = 4"))))
+        Assert.Equal({"2025", "2026"}, Directory.GetDirectories(Invio, "*", SearchOption.AllDirectories).Select(Function(D) Path.GetFileName(D)).OrderBy(Function(D) D))
+    End Sub
 
 End Class

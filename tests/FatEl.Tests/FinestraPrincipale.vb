@@ -18,6 +18,24 @@ Public Class FinestraPrincipale
     End Sub
 
     <Fact>
+    Public Sub EsciEIlComandoDiChiusuraChiudonoLaFinestra()
+        Ambiente.NuovoAvvio()
+        Dim F As New Frm_Principale
+        F.Show()
+        Ambiente.Attendi(3000)
+        F.CmdEsci.PerformClick()
+        Ambiente.Attendi(500)
+        Assert.True(F.IsDisposed)
+        ' WM_CLOSE, as the window manager's close button sends it
+        F = New Frm_Principale
+        F.Show()
+        Ambiente.Attendi(3000)
+        GetType(Form).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, {Message.Create(F.Handle, &H10, IntPtr.Zero, IntPtr.Zero)})
+        Ambiente.Attendi(500)
+        Assert.True(F.IsDisposed)
+    End Sub
+
+    <Fact>
     Public Sub SenzaDatabaseAvvisaEChiude()
         Ambiente.ScriviConfigurazione(Application.StartupPath, "Conf.ini", "127.0.0.1,14399" & vbLf & "sa" & vbLf & "pw" & vbLf & "-" & vbLf & "FATEL" & vbLf)
         Try

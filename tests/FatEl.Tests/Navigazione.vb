@@ -1,4 +1,5 @@
 Imports System.ComponentModel
+Imports System.IO
 Imports Xunit
 
 ''' <summary>The main window's sections, grid and forward panel (issue: events no code handled).</summary>
@@ -10,6 +11,8 @@ Public Class Navigazione
         Dim F As New Frm_Principale
         F.Show()
         Ambiente.Attendi(2000)
+        ' Month threshold off: the sample invoices are from late 2026
+        Ambiente.Evento(F.CmdSoglia, "OnClick", EventArgs.Empty)
         F.RD1.Checked = True
         Ambiente.Attendi(1000)
         Return F
@@ -23,25 +26,63 @@ Public Class Navigazione
     Public Sub DocumentiInSpedizioneConValoriEStato()
         Using F As Frm_Principale = Apri()
             Assert.Same(F.TabSpedizione, F.TabControlMain.SelectedTab)
-            ' Company 1: invoices 1-5 are recent, 6 is older than the threshold.
-            Assert.Equal({5, 4, 3, 2, 1}, Enumerable.Range(0, F.GridFE1.RowCount).Select(Function(R) Id(F, R)))
-            Dim Generata As DataGridViewRow = F.GridFE1.Rows(4)
+            Assert.Equal({6, 5, 4, 3, 2, 1}, Enumerable.Range(0, F.GridFE1.RowCount).Select(Function(R) Id(F, R)))
+            Dim Generata As DataGridViewRow = F.GridFE1.Rows(5)
             Assert.Equal("IT01234567890_00001.xml", Generata.Cells("nomefilexlm").Value)
             Assert.Equal("Gamma Costruzioni Srl", Generata.Cells("Denominazione_dest").Value)
-            Assert.Equal({1, 1, 1, 4, 3}, F.GridFE1.Rows.Cast(Of DataGridViewRow).Select(Function(R) CInt(R.Cells("BtnEsito").Tag)))
+            Assert.Equal({1, 1, 1, 1, 4, 3}, F.GridFE1.Rows.Cast(Of DataGridViewRow).Select(Function(R) CInt(R.Cells("BtnEsito").Tag)))
             ' Keyboard: space ticks the current row, a letter starts the search.
-            F.GridFE1.CurrentCell = F.GridFE1.Rows(4).Cells("id")
+            F.GridFE1.CurrentCell = F.GridFE1.Rows(5).Cells("id")
             Ambiente.Evento(F.GridFE1, "OnKeyPress", New KeyPressEventArgs(" "c))
-            Assert.Equal(1, F.GridFE1.Rows(4).Cells(0).Tag)
+            Assert.Equal(1, F.GridFE1.Rows(5).Cells(0).Tag)
             Ambiente.Evento(F.GridFE1, "OnKeyPress", New KeyPressEventArgs("G"c))
             Assert.Equal("G", F.TxtRicercaDati.Text)
-            Assert.Equal(1, F.GridFE1.CurrentRow.Index)
+            Assert.Equal(0, F.GridFE1.CurrentRow.Index)
+            ' With the 6-month threshold, invoice 6 (October 2025) is hidden.
             F.CmdSoglia.PerformClick()
-            Assert.Equal(6, Id(F, 0))
-            Assert.Equal(6, F.GridFE1.RowCount)
+            Assert.DoesNotContain(6, Enumerable.Range(0, F.GridFE1.RowCount).Select(Function(R) Id(F, R)))
             F.CmdEsci1.PerformClick()
             Assert.Same(F.TabMain, F.TabControlMain.SelectedTab)
             Assert.False(F.RD1.Checked)
+            F.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LeSpunteRestanoDopoIlFiltroESiAzzeranoColReset()
+        Using F As Frm_Principale = Apri()
+            Fatture.Clicca(F.GridFE1, 0, Fatture.Riga(F.GridFE1, 4))
+            Fatture.Clicca(F.GridFE1, 0, Fatture.Riga(F.GridFE1, 2))
+            ' Filter on "to create" and "no outcome yet": invoice 1 (created, to send) goes, the ticks stay
+            F.CmdFiltri.PerformClick()
+            F.ChkEsito1.Checked = False
+            F.ChkEsito2.Checked = True
+            F.ChkEsito5.Checked = True
+            F.CmdOK1.PerformClick()
+            Ambiente.Attendi(500)
+            Assert.Equal({0, 0, 1, 0, 1}, F.GridFE1.Rows.Cast(Of DataGridViewRow).Select(Function(R) CInt(R.Cells(0).Tag)))
+            Fatture.Clicca(F.GridFE1, 0, Fatture.Riga(F.GridFE1, 4))
+            Assert.Equal("Selezionati 1 record", F.Label6.Text)
+            ' Removing the filter resets the selection
+            F.CmdCancellaFiltri.PerformClick()
+            Fatture.Clicca(F.GridFE1, 0, Fatture.Riga(F.GridFE1, 3))
+            Assert.Equal("Selezionati 1 record", F.Label6.Text)
+            F.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LaColonnaDelloStatoEIlCampoPasswordPrendonoIlMouse()
+        Using F As Frm_Principale = Apri()
+            Dim Cella As Rectangle = F.GridFE1.GetCellDisplayRectangle(4, 0, False)
+            Ambiente.Evento(F.GridFE1, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, Cella.X + 5, Cella.Y + 5, 0))
+            Assert.NotEqual(Cursors.Default, F.GridFE1.Cursor)
+            F.RD3.Checked = True
+            F.TabConfigurazione.SelectedTab = F.TabAziendePEC
+            F.TxtPECPassword.Text = "alfa2026"
+            Ambiente.Attendi(500)
+            Ambiente.Evento(F.TxtPECPassword, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, F.TxtPECPassword.Width - 5, 5, 0))
+            Assert.NotEqual(Cursors.IBeam, F.TxtPECPassword.Cursor)
             F.Close()
         End Using
     End Sub
@@ -93,18 +134,56 @@ End Class
 Public Class CaricamentoInBackground
     Implements IClassFixture(Of Ambiente)
 
-    <Fact>
-    Public Sub OltreLePrimeCentoRigheIlRestoArrivaInBackground()
-        For Id As Integer = 1000 To 1119
+    ''' <summary>Adds invoices 1000 to Ultimo to company 1 and opens its sending grid once they are loaded.</summary>
+    Friend Shared Function ApriConAltreRighe(Ultimo As Integer) As Frm_Principale
+        For Id As Integer = 1000 To Ultimo
             Assert.True(Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("INSERT INTO FAT_EL (ditta, id, tipodoc, numerodoc, datadoc, oradoc) VALUES (1, " & Id & ", 'Fattura', '" & Id & "', '01/12/2026', '10:00')"))
         Next
-        Using F As Frm_Principale = Navigazione.Apri()
-            Dim Fine As Date = Now.AddSeconds(60)
-            Do While F.GridFE1.RowCount < 125 AndAlso Now < Fine
+        Dim F As Frm_Principale = Navigazione.Apri()
+        Dim Fine As Date = Now.AddSeconds(60)
+        Do While F.GridFE1.RowCount < Ultimo - 1000 + 7 AndAlso Now < Fine
+            Ambiente.Attendi(200)
+        Loop
+        Return F
+    End Function
+
+    <Fact>
+    Public Sub OltreLePrimeCentoRigheIlRestoArrivaInBackground()
+        Using F As Frm_Principale = ApriConAltreRighe(1119)
+            Assert.Equal(126, F.GridFE1.RowCount)
+            Assert.Equal(1, F.GridFE1.Rows(125).Cells("id").Value)
+            F.Close()
+        End Using
+    End Sub
+
+End Class
+
+''' <summary>The PDF viewer's toolbar on a grid print of several pages, on a database of its own.</summary>
+Public Class StampaDellaGriglia
+    Implements IClassFixture(Of Ambiente)
+
+    <Fact>
+    Public Sub IPulsantiDelVisoreFunzionanoNellaLoroCellaEStampanoSullaStampante()
+        Using F As Frm_Principale = CaricamentoInBackground.ApriConAltreRighe(1199)
+            F.CmdStampaSpedizione.PerformClick()
+            F.TabAnteprima.SelectedTab = F.TabPDF
+            Ambiente.Attendi(500)
+            Assert.InRange(F.PDFDocumentViewer.PageCount, 3, 100)
+            ' The button in the cell of "next page" (column 6) is the one that goes to page 2.
+            Dim Larghezze As Integer() = F.TlpPDF.GetColumnWidths()
+            Dim Punto As New Point(Larghezze.Take(6).Sum() + Larghezze(6) \ 2, F.TlpPDF.GetRowHeights()(0) \ 2)
+            CType(F.TlpPDF.GetChildAtPoint(Punto), Button).PerformClick()
+            Assert.Equal(2, F.PDFDocumentViewer.CurrentPageNumber)
+            ' Printed through the print dialog to the default queue of CUPS, cups-pdf writes the PDF into ~/PDF.
+            Dim Uscita As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+            Dim Prima As Integer = If(Directory.Exists(Uscita), Directory.GetFiles(Uscita).Length, 0)
+            Fatture.Rispondi(Sub(D) CType(D.AcceptButton, Button).PerformClick())
+            F.CmdPDF1.PerformClick()
+            Dim Fine As Date = Now.AddSeconds(30)
+            Do While (Not Directory.Exists(Uscita) OrElse Directory.GetFiles(Uscita).Length = Prima) AndAlso Now < Fine
                 Ambiente.Attendi(200)
             Loop
-            Assert.Equal(125, F.GridFE1.RowCount)
-            Assert.Equal(1, F.GridFE1.Rows(124).Cells("id").Value)
+            Assert.Equal(Prima + 1, Directory.GetFiles(Uscita).Length)
             F.Close()
         End Using
     End Sub

@@ -26,6 +26,7 @@ Public Class Posta
                 If Directory.Exists(Path.Combine(Cartella, Archivio)) Then Directory.Delete(Path.Combine(Cartella, Archivio), True)
                 Directory.CreateDirectory(Path.Combine(Cartella, Archivio))
             Next
+            Directory.CreateDirectory(Path.Combine(Cartella, "Archivio_XSL"))
             For Each Uids As String In Directory.GetFiles(Path.Combine(Cartella, "Archivio_XSL"), "POP3_UIDs*")
                 File.Delete(Uids)
             Next
@@ -45,6 +46,8 @@ Public Class Posta
         Dim F As New Frm_Principale
         F.Show()
         Ambiente.Attendi(3000)
+        ' Month threshold off: the sample invoices are from late 2026
+        Ambiente.Evento(F.CmdSoglia, "OnClick", EventArgs.Empty)
         F.RD3.Checked = True
         F.TabConfigurazione.SelectedTab = F.TabAziendePEC
         F.CboAziende.SelectedIndex = 1
@@ -115,10 +118,13 @@ Public Class Posta
         End Using
     End Function
 
-    ''' <summary>The file of invoice 1, which the sample data has as generated: without the mandatory data.</summary>
+    ''' <summary>The file of invoice 1, which the sample data has as generated, without two mandatory elements.</summary>
     Private Shared Sub Fattura1Incompleta()
+        Dim Fattura As XDocument = XDocument.Load(Path.Combine(Ambiente.Radice, "stubs/SqlServer/Archivio_Invio/2026/IT01234567890_00001.xml"))
+        Fattura.Descendants("CessionarioCommittente").Descendants("Indirizzo").Remove()
+        Fattura.Descendants("DatiGeneraliDocumento").Elements("Numero").Remove()
         Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Archivio_Invio", "2026"))
-        File.WriteAllText(Path.Combine(Application.StartupPath, "Archivio_Invio", "2026", "IT01234567890_00001.xml"), "<p:FatturaElettronica versione=""FPR12"" xmlns:p=""http://ivaservizi.agenziaentrate.gov.it/docs/xsd/fatture/v1.2""><FatturaElettronicaHeader/></p:FatturaElettronica>")
+        Fattura.Save(Path.Combine(Application.StartupPath, "Archivio_Invio", "2026", "IT01234567890_00001.xml"))
     End Sub
 
     Private Shared Function Campo(Colonna As String, Id As Integer) As String
@@ -207,6 +213,7 @@ Public Class Posta
 
     <Fact>
     Public Sub EsitoEFatturaFornitoreConImap()
+        Fattura1Incompleta()
         Using F As Frm_Principale = Apri()
             F.CboProtocollo.SelectedIndex = 1
             F.TxtReceiveHost.Text = "127.0.0.1"
@@ -222,12 +229,22 @@ Public Class Posta
             Assert.Equal("1", Campo("esitoXlm", 4))
             Assert.Equal(CByte(6), F.GridFE1.Rows.Cast(Of DataGridViewRow).First(Function(R) R.Cells("id").Value = 4).Cells("BtnEsito").Tag)
             Assert.Equal("1", Ambiente.Valore("SELECT COUNT(*) FROM FAT_ARCARR WHERE ditta = 1 AND nomefilexlm = 'IT09876543210_000A1.xml'"))
+            ' Re-read up to today with the filter: the mail already read is skipped, the new rejection is recorded
+            CliccaCella(F.GridFE1, 2, 1)
+            SdI()
+            F.MenuFiltroPosta.PerformClick()
+            F.RbtFiltroEmail2.Checked = True
+            F.DtpDa3.Value = Today.AddDays(-1)
+            F.DtpA3.Value = Today
+            F.CmdOK4.PerformClick()
+            Assert.Equal("IT01234567890_00001_NS_001.xml", Campo("nomefilediritorno", 1))
+            Assert.Equal("1", Ambiente.Valore("SELECT COUNT(*) FROM FAT_ARCARR WHERE ditta = 1"))
             F.Close()
         End Using
     End Sub
 
     <Fact>
-    Public Sub ScartoRegistraIlTestoDellErrore()
+    Public Sub ScartoRegistraOgniErroreEIlReinvioIlNuovoNome()
         Fattura1Incompleta()
         Using F As Frm_Principale = Apri()
             F.RD1.Checked = True
@@ -235,9 +252,24 @@ Public Class Posta
             SdI()
             F.CmdEsitoSpedizioni1.PerformClick()
             Assert.Equal("", Campo("esitoXlm", 1))
-            Assert.StartsWith("Esito con errori Notifica di scarto:  Errore 00200 File non conforme al formato : elemento FatturaElettronicaHeader/DatiTrasmissione", Campo("percheesitoerr", 1))
+            Assert.StartsWith("Esito con errori Notifica di scarto:  Errore 00200 File non conforme al formato : elemento FatturaElettronicaHeader/CessionarioCommittente/Sede/Indirizzo", Campo("percheesitoerr", 1))
+            Assert.Contains("Errore 00200 File non conforme al formato : elemento FatturaElettronicaBody/DatiGenerali/DatiGeneraliDocumento/Numero", Campo("percheesitoerr", 1))
             Assert.Equal("IT01234567890_00001_NS_001.xml", Campo("nomefilediritorno", 1))
             Assert.Equal(CByte(5), F.GridFE1.Rows.Cast(Of DataGridViewRow).First(Function(R) R.Cells("id").Value = 1).Cells("BtnEsito").Tag)
+            ' Column 4 shows the rejected file as a tree with the errors
+            CliccaCella(F.GridFE1, 4, 1)
+            Assert.True(F.PanelINFO.Visible)
+            Assert.Contains("IT01234567890_00001.xml", F.XmlTreeView.Controls.Find("LabelFileName", True)(0).Text)
+            F.CmdChiudiAnteprima.PerformClick()
+            ' Sent again under a new number, the SdI's answer finds it (once the first send's attachment has let go of the file)
+            GC.Collect()
+            GC.WaitForPendingFinalizers()
+            Dim Nuovo As String = "IT01234567890_" & New Classe_FatturaXML().Base36Encode(Val(Ambiente.Valore("SELECT valore FROM FAT_ELPARAP WHERE id = 15"))) & ".xml"
+            CliccaCella(F.GridFE1, 2, 1)
+            Assert.Equal(Nuovo, Campo("nomefilexlm", 1))
+            SdI()
+            F.CmdEsitoSpedizioni1.PerformClick()
+            Assert.Equal(Nuovo.Replace(".xml", "_NS_001.xml"), Campo("nomefilediritorno", 1))
             F.Close()
         End Using
     End Sub
@@ -283,10 +315,12 @@ Public Class Posta
         Try
             Directory.CreateDirectory(Path.Combine(Ambiente.CartellaTest, "PDF", "2026"))
             File.WriteAllText(Path.Combine(Ambiente.CartellaTest, "PDF", "2026", "1001 - Fattura 1.pdf"), "%PDF-1.4")
-            Ambiente.Esegui("INOLTRA_EMAIL_PROGRAMMA", "1001|studio@pec.studio.test|Fattura 1|In allegato la fattura|2")
+            Directory.CreateDirectory(Path.Combine(Ambiente.CartellaTest, "Archivio_Invio", "2026"))
+            File.Copy(Path.Combine(Ambiente.Radice, "stubs/SqlServer/Archivio_Invio/2026/IT01234567890_00001.xml"), Path.Combine(Ambiente.CartellaTest, "Archivio_Invio", "2026", "IT01234567890_00001.xml"))
+            Ambiente.Esegui("INOLTRA_EMAIL_PROGRAMMA", "1001|studio@pec.studio.test|Fattura 1|In allegato la fattura|3")
             Dim Inoltro As MimeMessage = Messaggi("studio@pec.studio.test").Single
             Assert.Equal("FATTURA 1", Inoltro.Subject)
-            Assert.Equal("1001 - Fattura 1.pdf", Inoltro.Attachments.Single.ContentType.Name)
+            Assert.Equal({"IT01234567890_00001.xml", "1001 - Fattura 1.pdf"}, Inoltro.Attachments.Select(Function(A) A.ContentType.Name))
         Finally
             Ambiente.ScriviOliged(Ambiente.CartellaTest)
         End Try
