@@ -274,6 +274,10 @@ Partial Public Class Frm_Principale
                         Diagnostics.Debugger.Break()
                         EsitoInvio = "True"
                     End If
+                    ' Each attachment keeps its file open until disposed, and a resend rewrites and renames that file.
+                    For Each Allegato As Net.Mail.Attachment In ElencoAllegati
+                        Allegato.Dispose()
+                    Next
 
 
                     ' SendEmail returns a space-separated string. A first word of "True" means

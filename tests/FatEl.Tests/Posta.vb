@@ -261,9 +261,7 @@ Public Class Posta
             Assert.True(F.PanelINFO.Visible)
             Assert.Contains("IT01234567890_00001.xml", F.XmlTreeView.Controls.Find("LabelFileName", True)(0).Text)
             F.CmdChiudiAnteprima.PerformClick()
-            ' Sent again under a new number, the SdI's answer finds it (once the first send's attachment has let go of the file)
-            GC.Collect()
-            GC.WaitForPendingFinalizers()
+            ' Sent again under a new number, the SdI's answer finds it
             Dim Nuovo As String = "IT01234567890_" & New Classe_FatturaXML().Base36Encode(Val(Ambiente.Valore("SELECT valore FROM FAT_ELPARAP WHERE id = 15"))) & ".xml"
             CliccaCella(F.GridFE1, 2, 1)
             Assert.Equal(Nuovo, Campo("nomefilexlm", 1))
