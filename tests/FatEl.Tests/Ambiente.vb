@@ -76,6 +76,15 @@ Public Class Ambiente
         GetType(Control).GetMethod(Metodo, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Controllo, {Argomenti})
     End Sub
 
+    ''' <summary>Shows the main window once it has loaded, with the month threshold off: the sample invoices are from late 2026.</summary>
+    Public Shared Function ApriFinestra() As Frm_Principale
+        Dim F As New Frm_Principale
+        F.Show()
+        Attendi(3000)
+        Evento(F.CmdSoglia, "OnClick", EventArgs.Empty)
+        Return F
+    End Function
+
     ''' <summary>Lets the forms handle their pending messages for a while.</summary>
     Public Shared Sub Attendi(Millisecondi As Integer)
         Dim Fine As Date = Now.AddMilliseconds(Millisecondi)

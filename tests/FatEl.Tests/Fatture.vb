@@ -247,11 +247,7 @@ Public Class Fatture
 
     ''' <summary>Opens the main window on the sending (RD1) or receiving (RD2) tab of the first company.</summary>
     Private Shared Function Apri(Spedizione As Boolean) As Frm_Principale
-        Dim F As New Frm_Principale
-        F.Show()
-        Ambiente.Attendi(3000)
-        ' Month threshold off: the sample invoices are from late 2026
-        Ambiente.Evento(F.CmdSoglia, "OnClick", EventArgs.Empty)
+        Dim F As Frm_Principale = Ambiente.ApriFinestra()
         If Spedizione Then F.RD1.Checked = True Else F.RD2.Checked = True
         Ambiente.Attendi(1500)
         Return F

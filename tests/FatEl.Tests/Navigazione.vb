@@ -8,11 +8,7 @@ Public Class Navigazione
 
     Friend Shared Function Apri() As Frm_Principale
         Ambiente.NuovoAvvio()
-        Dim F As New Frm_Principale
-        F.Show()
-        Ambiente.Attendi(2000)
-        ' Month threshold off: the sample invoices are from late 2026
-        Ambiente.Evento(F.CmdSoglia, "OnClick", EventArgs.Empty)
+        Dim F As Frm_Principale = Ambiente.ApriFinestra()
         F.RD1.Checked = True
         Ambiente.Attendi(1000)
         Return F

@@ -43,11 +43,7 @@ Public Class Posta
 
     ''' <summary>Opens the main window with Alfa's PEC data and runs the test mail, as a user does before sending.</summary>
     Private Shared Function Apri() As Frm_Principale
-        Dim F As New Frm_Principale
-        F.Show()
-        Ambiente.Attendi(3000)
-        ' Month threshold off: the sample invoices are from late 2026
-        Ambiente.Evento(F.CmdSoglia, "OnClick", EventArgs.Empty)
+        Dim F As Frm_Principale = Ambiente.ApriFinestra()
         F.RD3.Checked = True
         F.TabConfigurazione.SelectedTab = F.TabAziendePEC
         F.CboAziende.SelectedIndex = 1
