@@ -115,6 +115,7 @@ Partial Public Class Frm_Principale
                             Dim NewData As DateTime
                             For I As Integer = 0 To Me.CboAzienda.Items.Count - 1
                                 DatiAzienda = CType(DatiAziende("ID" & Me.CboAzienda.Items.Item(I).Value.ToString), Collections.Hashtable)
+                                tmpFattErr = ""
 
                                 If Xml.SelectSingleNode("//FatturaElettronicaHeader/CessionarioCommittente/DatiAnagrafici/IdFiscaleIVA/IdPaese") IsNot Nothing Then PARTITAIVA = Xml.SelectSingleNode("//FatturaElettronicaHeader/CessionarioCommittente/DatiAnagrafici/IdFiscaleIVA/IdPaese").InnerText.Trim
                                 If Xml.SelectSingleNode("//FatturaElettronicaHeader/CessionarioCommittente/DatiAnagrafici/IdFiscaleIVA/IdCodice") IsNot Nothing Then CODICEFISCALE = Xml.SelectSingleNode("//FatturaElettronicaHeader/CessionarioCommittente/DatiAnagrafici/IdFiscaleIVA/IdCodice").InnerText.Trim

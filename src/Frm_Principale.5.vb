@@ -117,6 +117,7 @@ Partial Public Class Frm_Principale
                 Dim A As Date = DateAdd(DateInterval.Month, -TlpSoglia.Tag, Now.Date)
                 GHead.RowFilter = "ditta = " & CboAzienda.SelectedItem.Value.ToString & " AND datafe > #" & A.ToString("yyyy-MM-dd") & "#"
             End If
+            Filtro1 = GHead.RowFilter
 
             ' ToTable copies the filtered rows, so the grid keeps its rows when GHead's filter
             ' changes later.

@@ -68,6 +68,19 @@ Public Class Navigazione
     End Sub
 
     <Fact>
+    Public Sub IlFiltroDopoIlCambioDAziendaMostraLeSueRighe()
+        Using F As Frm_Principale = Apri()
+            F.CboAzienda.SelectedIndex = 1
+            F.CmdFiltri.PerformClick()
+            F.LsvClienti.FindItemWithText("Zeta Informatica Srl").Checked = True
+            F.CmdOK1.PerformClick()
+            Ambiente.Attendi(500)
+            Assert.Equal({9, 7}, Enumerable.Range(0, F.GridFE1.RowCount).Select(Function(R) Id(F, R)))
+            F.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LaColonnaDelloStatoEIlCampoPasswordPrendonoIlMouse()
         Using F As Frm_Principale = Apri()
             Dim Cella As Rectangle = F.GridFE1.GetCellDisplayRectangle(4, 0, False)

@@ -75,8 +75,8 @@ Public Class Posta
         End Using
     End Sub
 
-    ''' <summary>The SdI delivers to Alfa a supplier invoice of Beta.</summary>
-    Private Shared Sub FatturaFornitore()
+    ''' <summary>The SdI delivers to Alfa a supplier invoice of Beta, by default to Alfa as the buyer.</summary>
+    Private Shared Sub FatturaFornitore(Optional Acquirente As String = "01234567890")
         Dim Nome As String = Path.Combine(Path.GetTempPath, "IT09876543210_000A1.xml")
         Dim Fattura As XElement =
             <p:FatturaElettronica versione="FPR12" xmlns:p="http://ivaservizi.agenziaentrate.gov.it/docs/xsd/fatture/v1.2">
@@ -84,7 +84,7 @@ Public Class Posta
                     <DatiTrasmissione><IdTrasmittente><IdPaese>IT</IdPaese><IdCodice>09876543210</IdCodice></IdTrasmittente><ProgressivoInvio>000A1</ProgressivoInvio><FormatoTrasmissione>FPR12</FormatoTrasmissione><CodiceDestinatario>0000000</CodiceDestinatario></DatiTrasmissione>
                     <CedentePrestatore><DatiAnagrafici><IdFiscaleIVA><IdPaese>IT</IdPaese><IdCodice>09876543210</IdCodice></IdFiscaleIVA><Anagrafica><Denominazione>Beta Servizi Spa</Denominazione></Anagrafica><RegimeFiscale>RF01</RegimeFiscale></DatiAnagrafici>
                         <Sede><Indirizzo>Corso Umberto I</Indirizzo><CAP>80138</CAP><Comune>Napoli</Comune><Nazione>IT</Nazione></Sede></CedentePrestatore>
-                    <CessionarioCommittente><DatiAnagrafici><IdFiscaleIVA><IdPaese>IT</IdPaese><IdCodice>01234567890</IdCodice></IdFiscaleIVA><Anagrafica><Denominazione>Alfa Forniture Srl</Denominazione></Anagrafica></DatiAnagrafici>
+                    <CessionarioCommittente><DatiAnagrafici><IdFiscaleIVA><IdPaese>IT</IdPaese><IdCodice><%= Acquirente %></IdCodice></IdFiscaleIVA><Anagrafica><Denominazione>Alfa Forniture Srl</Denominazione></Anagrafica></DatiAnagrafici>
                         <Sede><Indirizzo>Via Roma</Indirizzo><CAP>20121</CAP><Comune>Milano</Comune><Nazione>IT</Nazione></Sede></CessionarioCommittente>
                 </FatturaElettronicaHeader>
                 <FatturaElettronicaBody>
@@ -186,6 +186,17 @@ Public Class Posta
     End Sub
 
     <Fact>
+    Public Sub ReinvioDaRigaDiComandoDopoUnInvioFallito()
+        Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_ELPARAP SET valore = 'True' WHERE id = 14")
+        Ambiente.Esegui("GENERA", "AZI1", "DOC4")
+        Dim Primo As String = Campo("nomefilexlm", 4)
+        Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_EL SET inviatoXlm = '0', percheesitoerr = 'Timeout' WHERE ditta = 1 AND id = 4")
+        Ambiente.Esegui("INVIA", "AZI1", "DOC4")
+        Assert.NotEqual(Primo, Campo("nomefilexlm", 4))
+        Assert.Equal({Campo("nomefilexlm", 4)}, Messaggi("sdi01@pec.fatturapa.it").Single.Attachments.Select(Function(A) A.ContentType.Name))
+    End Sub
+
+    <Fact>
     Public Sub EsitoEFatturaFornitoreConPop3FiltratiPerData()
         Using F As Frm_Principale = Apri()
             F.RD1.Checked = True
@@ -203,6 +214,18 @@ Public Class Posta
             Assert.Equal("1", Ambiente.Valore("SELECT COUNT(*) FROM FAT_ARCARR WHERE ditta = 1 AND nomefilexlm = 'IT09876543210_000A1.xml' AND errore = '' AND mittente = 'Beta Servizi Spa'"))
             Assert.True(File.Exists(Path.Combine(Application.StartupPath, "Archivio_Ricezione", "2026", "IT09876543210_000A1.xml")))
             Assert.Equal(1, F.GridFE2.RowCount)
+            F.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LaFatturaPerBetaESegnalataSoloPerLeAltreAziende()
+        Using F As Frm_Principale = Apri()
+            FatturaFornitore("09876543210")
+            F.RD2.Checked = True
+            F.CmdEsitoRicezioni1.PerformClick()
+            Assert.Equal("", Ambiente.Valore("SELECT errore FROM FAT_ARCARR WHERE ditta = 2"))
+            Assert.StartsWith("Errore nei dati indicati nella fattura", Ambiente.Valore("SELECT errore FROM FAT_ARCARR WHERE ditta = 1"))
             F.Close()
         End Using
     End Sub
