@@ -446,8 +446,8 @@ Public Class Classe_Automatismi
                         If Documenti(i).Check Then
                             Dim IdDoc As String = IdDocumento(Documenti(i).Doc)
                             Dim Index As Integer = IIf(ZipUnico = True, 0, i)
+                            Dim FatturaEL As DataRowView = TabFatEl(TabFatEl.Find({IDAzienda, Val(Documenti(i).Doc)}))
                             If result = "Esito non ricevuto" Then
-                                Dim FatturaEL As DataRowView = TabFatEl(TabFatEl.Find({IDAzienda, Val(Documenti(i).Doc)}))
                                 If FatturaEL.Item("percheesitoerr").Trim <> "" Then
                                     If Not SalvaParametro(15, Convert.ToString(Val(LeggiParametro(15)) + 1)) Then Debug.LOG("ERRORE GeneraFileXML -Errore nel salvataggio del progressivo nella tabella " & IIf(Convert.ToBoolean(LeggiParametro(16)), "''FATEL_PARAP'', ID parametro 15", "''parap'' di Windistri"))
                                 End If
@@ -460,7 +460,7 @@ Public Class Classe_Automatismi
                                     Debug.LOG("Invio del file " & FilePerAllegato(Index).Substring(FilePerAllegato(Index).LastIndexOf("\") + 1) & " eseguito correttamente")
                                 End If
                             Else
-                                UpdQuery = "UPDATE FAT_EL SET inviatoXlm = '0', esitoXlm = '', percheesitoerr = '" & result.Split(New Char() {" "})(1).Trim.Replace("'", "") & "', modalitadiinvio = '', " & UpdQuery3 & "nomedelfilezip = '', log_invio = @File WHERE ditta = " & IDAzienda.ToString & " AND id = " & IdDoc
+                                UpdQuery = "UPDATE FAT_EL SET inviatoXlm = '0', esitoXlm = '', percheesitoerr = '" & result.Split(New Char() {" "})(1).Trim.Replace("'", "") & "', modalitadiinvio = '', nomefilexlm = '" & FatturaEL.Item("nomefilexlm").Trim.Replace("'", "''") & "', " & UpdQuery3 & "nomedelfilezip = '', log_invio = @File WHERE ditta = " & IDAzienda.ToString & " AND id = " & IdDoc
                                 If ZipFile Then
                                     UpdValue1 = ", 'INVIA_ERR', 'Il file " & FilePerAllegato(Index).Substring(FilePerAllegato(Index).LastIndexOf("\") + 1) & " non è stato inviato per problemi di trasmissione; ID = " & IdDoc & "'"
                                     Debug.LOG("Il file " & FilePerAllegato(Index).Substring(FilePerAllegato(Index).LastIndexOf("\") + 1) & " non è stato inviato per problemi di trasmissione; ID = " & Documenti(i).Doc)

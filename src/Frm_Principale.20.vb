@@ -357,7 +357,7 @@ Partial Public Class Frm_Principale
 
                                 EsitoImmagine = ResizeImage(My.Resources.LedGiallo, WidthImage, HeightImage, False)
                                 SfondoBloccato(Me, True, 500, "Invio mail PEC non riuscito")
-                                Sql = "UPDATE FAT_EL SET inviatoXlm = '0', esitoXlm = '', percheesitoerr = '" & EsitoInvio.Split(" ")(1).Trim.Replace("'", "").Replace(Environment.NewLine, " ") & "', modalitadiinvio = '', " & FileInviatiPerPEC & "nomedelfilezip = '', log_invio = @File WHERE ditta = " & Ditta.ToString & " AND id IN (" & IDs(X).ToString & ")"
+                                Sql = "UPDATE FAT_EL SET inviatoXlm = '0', esitoXlm = '', percheesitoerr = '" & EsitoInvio.Split(" ")(1).Trim.Replace("'", "").Replace(Environment.NewLine, " ") & "', modalitadiinvio = '', nomefilexlm = '" & HeaderFE(IndiceOF).Item("nomefilexlm").Trim.Replace("'", "''") & "', " & FileInviatiPerPEC & "nomedelfilezip = '', log_invio = @File WHERE ditta = " & Ditta.ToString & " AND id IN (" & IDs(X).ToString & ")"
 
                                 If ChkZipFile.Checked Then
                                     QueryZIP = ", 'INVIA_ERR', 'Il file " & FileZip(Y).Substring(FileZip(Y).LastIndexOf("\") + 1).Replace("'", "''") & " non è stato inviato per problemi di trasmissione; ID = " & IDs(X).ToString & "'"

@@ -197,6 +197,20 @@ Public Class Posta
     End Sub
 
     <Fact>
+    Public Sub UnReinvioFallitoLasciaIlNomeDelFileRinominato()
+        Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_ELPARAP SET valore = 'True' WHERE id = 14")
+        Ambiente.Esegui("GENERA", "AZI1", "DOC4")
+        Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_EL SET inviatoXlm = '0', percheesitoerr = 'Timeout' WHERE ditta = 1 AND id = 4")
+        Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_ELPARAM SET pec_Porta = 1 WHERE id_ditta = 1")
+        Ambiente.Esegui("INVIA", "AZI1", "DOC4")
+        Assert.Equal("0", Campo("inviatoXlm", 4))
+        Assert.True(File.Exists(Path.Combine(Ambiente.CartellaTest, "Archivio_Invio", "2026", Campo("nomefilexlm", 4))))
+        Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_ELPARAM SET pec_Porta = 2525 WHERE id_ditta = 1")
+        Ambiente.Esegui("INVIA", "AZI1", "DOC4")
+        Assert.Equal({Campo("nomefilexlm", 4)}, Messaggi("sdi01@pec.fatturapa.it").Single.Attachments.Select(Function(A) A.ContentType.Name))
+    End Sub
+
+    <Fact>
     Public Sub EsitoEFatturaFornitoreConPop3FiltratiPerData()
         Using F As Frm_Principale = Apri()
             F.RD1.Checked = True
