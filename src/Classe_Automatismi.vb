@@ -447,10 +447,10 @@ Public Class Classe_Automatismi
                             Dim IdDoc As String = IdDocumento(Documenti(i).Doc)
                             Dim Index As Integer = IIf(ZipUnico = True, 0, i)
                             Dim FatturaEL As DataRowView = TabFatEl(TabFatEl.Find({IDAzienda, Val(Documenti(i).Doc)}))
+                            If FatturaEL.Item("percheesitoerr").Trim <> "" Then
+                                If Not SalvaParametro(15, Convert.ToString(Val(LeggiParametro(15)) + 1)) Then Debug.LOG("ERRORE GeneraFileXML -Errore nel salvataggio del progressivo nella tabella " & IIf(Convert.ToBoolean(LeggiParametro(16)), "''FATEL_PARAP'', ID parametro 15", "''parap'' di Windistri"))
+                            End If
                             If result = "Esito non ricevuto" Then
-                                If FatturaEL.Item("percheesitoerr").Trim <> "" Then
-                                    If Not SalvaParametro(15, Convert.ToString(Val(LeggiParametro(15)) + 1)) Then Debug.LOG("ERRORE GeneraFileXML -Errore nel salvataggio del progressivo nella tabella " & IIf(Convert.ToBoolean(LeggiParametro(16)), "''FATEL_PARAP'', ID parametro 15", "''parap'' di Windistri"))
-                                End If
                                 UpdQuery = "UPDATE FAT_EL SET inviatoXlm = '1', percheesitoerr = '', esitoXlm = '', dataeorainvioxlm = '" & Now.ToString("dd/MM/yyyy HH:mm") & "', modalitadiinvio = 'Trasmissione tramite PEC', nomefilexlm = '" & FatturaEL.Item("nomefilexlm").Trim.Replace("'", "''") & "', " & UpdQuery3 & "nomedelfilezip = '" & IIf(ZipUnico = True, NomeFileZip, FilePerAllegato(Index)).Substring(FilePerAllegato(Index).LastIndexOf("\") + 1) & "', log_invio = @File WHERE ditta = " & IDAzienda.ToString & " AND id = " & IdDoc
                                 If ZipFile Then
                                     UpdValue1 = ", 'INVIA_OK', 'Invio completato del file " & FileForAttach(Index).Substring(FileForAttach(Index).LastIndexOf("\") + 1) & " che è stato allegato nello zip " & IIf(ZipUnico = True, NomeFileZip.Substring(NomeFileZip.LastIndexOf("\") + 1), FilePerAllegato(Index).Substring(FilePerAllegato(Index).LastIndexOf("\") + 1)) & "'"

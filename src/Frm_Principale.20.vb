@@ -305,14 +305,14 @@ Partial Public Class Frm_Principale
                             Dim Y As Integer = IIf(ChkZipUnico.Checked, 0, X)
                             Dim IndiceOF As Integer = HeaderFE.Find({Ditta, IDs(X)})
 
-                            If EsitoInvio = "Esito non ricevuto" Then
+                            ' The send counter is advanced for rows being resent (Tag 5), whose file
+                            ' took its number, whether the mail was accepted or not. A failed save is
+                            ' logged but does not stop the update.
+                            If Row.Cells("BtnEsito").Tag = 5 AndAlso Not SalvaParametro(15, Convert.ToString(Val(LeggiParametro(15, False)) + 1)) Then
+                                Debug.LOG("ERRORE GeneraFileXML -Errore nel salvataggio del progressivo nella tabella " & IIf(Convert.ToBoolean(LeggiParametro(16, False)), "''FATEL_PARAP'', ID parametro 15", "''parap'' di Windistri"))
+                            End If
 
-                                ' The send counter is advanced only here, for rows being resent
-                                ' (Tag 5) and only after the mail was accepted. A failed save is
-                                ' logged but does not stop the update.
-                                If Row.Cells("BtnEsito").Tag = 5 AndAlso Not SalvaParametro(15, Convert.ToString(Val(LeggiParametro(15, False)) + 1)) Then
-                                    Debug.LOG("ERRORE GeneraFileXML -Errore nel salvataggio del progressivo nella tabella " & IIf(Convert.ToBoolean(LeggiParametro(16, False)), "''FATEL_PARAP'', ID parametro 15", "''parap'' di Windistri"))
-                                End If
+                            If EsitoInvio = "Esito non ricevuto" Then
 
                                 EsitoImmagine = ResizeImage(My.Resources.LedArancio, WidthImage, HeightImage, False)
                                 SfondoBloccato(Me, True, 500, "Invio File XML completato")

@@ -966,7 +966,9 @@ Module Modulo_Generale
             Dim bmp As New Bitmap(Form.Size.Width, Form.Size.Height)
             Using g As Graphics = Graphics.FromImage(bmp)
                 If BmpSfondo Is Nothing Then
-                    g.CopyFromScreen(pos.X, pos.Y, 0, 0, bmp.Size)
+                    ' Only the part of the window that lies on its screen is copied, to the same place in the bitmap.
+                    Dim Visibile As Rectangle = Rectangle.Intersect(Form.Bounds, Screen.FromControl(Form).Bounds)
+                    g.CopyFromScreen(Visibile.X, Visibile.Y, Visibile.X - pos.X, Visibile.Y - pos.Y, Visibile.Size)
                     BmpSfondo = bmp
                     ' Alpha 55 of 255 lays black over the capture at about 22% opacity.
                     Dim br As New SolidBrush(Color.FromArgb(55, Color.Black))

@@ -36,6 +36,19 @@ Public Class FinestraPrincipale
     End Sub
 
     <Fact>
+    Public Sub OltreIlBordoDelloSchermoLaFinestraSiBloccaESiSblocca()
+        Using F As Frm_Principale = Ambiente.ApriFinestra()
+            F.Location = New Point(Screen.FromControl(F).Bounds.Right - 300, 0)
+            Ambiente.Attendi(500)
+            Modulo_Generale.SfondoBloccato(F, True)
+            Assert.Single(F.Controls.Find("PB", True))
+            Modulo_Generale.SfondoBloccato(F, False)
+            Assert.Empty(F.Controls.Find("PB", True))
+            F.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SenzaDatabaseAvvisaEChiude()
         Ambiente.ScriviConfigurazione(Application.StartupPath, "Conf.ini", "127.0.0.1,14399" & vbLf & "sa" & vbLf & "pw" & vbLf & "-" & vbLf & "FATEL" & vbLf)
         Try

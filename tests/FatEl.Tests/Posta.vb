@@ -204,7 +204,10 @@ Public Class Posta
         Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_ELPARAM SET pec_Porta = 1 WHERE id_ditta = 1")
         Ambiente.Esegui("INVIA", "AZI1", "DOC4")
         Assert.Equal("0", Campo("inviatoXlm", 4))
-        Assert.True(File.Exists(Path.Combine(Ambiente.CartellaTest, "Archivio_Invio", "2026", Campo("nomefilexlm", 4))))
+        ' The renamed file's number is not handed to the next invoice generated
+        Ambiente.Esegui("GENERA", "AZI1", "DOC3")
+        Assert.NotEqual(Campo("nomefilexlm", 4), Campo("nomefilexlm", 3))
+        Assert.Equal("4", XDocument.Load(Path.Combine(Ambiente.CartellaTest, "Archivio_Invio", "2026", Campo("nomefilexlm", 4))).Descendants("DatiGeneraliDocumento").Elements("Numero").Single.Value)
         Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_ELPARAM SET pec_Porta = 2525 WHERE id_ditta = 1")
         Ambiente.Esegui("INVIA", "AZI1", "DOC4")
         Assert.Equal({Campo("nomefilexlm", 4)}, Messaggi("sdi01@pec.fatturapa.it").Single.Attachments.Select(Function(A) A.ContentType.Name))
@@ -301,6 +304,23 @@ Public Class Posta
             SdI()
             F.CmdEsitoSpedizioni1.PerformClick()
             Assert.Equal(Nuovo.Replace(".xml", "_NS_001.xml"), Campo("nomefilediritorno", 1))
+            F.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnReinvioFallitoDallaGrigliaNonCedeIlSuoNumero()
+        Fattura1Incompleta()
+        Using F As Frm_Principale = Apri()
+            F.RD1.Checked = True
+            CliccaCella(F.GridFE1, 2, 1)
+            SdI()
+            F.CmdEsitoSpedizioni1.PerformClick()
+            F.TxtSMTPPort.Text = "1"
+            CliccaCella(F.GridFE1, 2, 1)
+            Assert.Equal("0", Campo("inviatoXlm", 1))
+            CliccaCella(F.GridFE1, 1, 3)
+            Assert.NotEqual(Campo("nomefilexlm", 1), Campo("nomefilexlm", 3))
             F.Close()
         End Using
     End Sub
