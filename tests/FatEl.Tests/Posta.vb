@@ -123,6 +123,14 @@ Public Class Posta
         Fattura.Save(Path.Combine(Application.StartupPath, "Archivio_Invio", "2026", "IT01234567890_00001.xml"))
     End Sub
 
+    ''' <summary>Sends invoice 1 from the sending grid and downloads the SdI's rejection.</summary>
+    Private Shared Sub Fattura1Scartata(F As Frm_Principale)
+        F.RD1.Checked = True
+        CliccaCella(F.GridFE1, 2, 1)
+        SdI()
+        F.CmdEsitoSpedizioni1.PerformClick()
+    End Sub
+
     Private Shared Function Campo(Colonna As String, Id As Integer) As String
         Return Ambiente.Valore("SELECT " & Colonna & " FROM FAT_EL WHERE id = " & Id)
     End Function
@@ -283,10 +291,7 @@ Public Class Posta
     Public Sub ScartoRegistraOgniErroreEIlReinvioIlNuovoNome()
         Fattura1Incompleta()
         Using F As Frm_Principale = Apri()
-            F.RD1.Checked = True
-            CliccaCella(F.GridFE1, 2, 1)
-            SdI()
-            F.CmdEsitoSpedizioni1.PerformClick()
+            Fattura1Scartata(F)
             Assert.Equal("", Campo("esitoXlm", 1))
             Assert.StartsWith("Esito con errori Notifica di scarto:  Errore 00200 File non conforme al formato : elemento FatturaElettronicaHeader/CessionarioCommittente/Sede/Indirizzo", Campo("percheesitoerr", 1))
             Assert.Contains("Errore 00200 File non conforme al formato : elemento FatturaElettronicaBody/DatiGenerali/DatiGeneraliDocumento/Numero", Campo("percheesitoerr", 1))
@@ -312,10 +317,7 @@ Public Class Posta
     Public Sub UnReinvioFallitoDallaGrigliaNonCedeIlSuoNumero()
         Fattura1Incompleta()
         Using F As Frm_Principale = Apri()
-            F.RD1.Checked = True
-            CliccaCella(F.GridFE1, 2, 1)
-            SdI()
-            F.CmdEsitoSpedizioni1.PerformClick()
+            Fattura1Scartata(F)
             F.TxtSMTPPort.Text = "1"
             CliccaCella(F.GridFE1, 2, 1)
             Assert.Equal("0", Campo("inviatoXlm", 1))
