@@ -373,6 +373,7 @@ Partial Public Class Frm_Principale
                                 Row.Cells("BtnEsito").Tag = 3
 
                                 GRows1(Row.Index).Item("inviatoXlm") = "0"
+                                GRows1(Row.Index).Item("nomefilexlm") = HeaderFE(IndiceOF).Item("nomefilexlm")
                                 GRows1(Row.Index).Item("esitoXlm") = ""
                                 GRows1(Row.Index).Item("percheesitoerr") = EsitoInvio.Split(" ")(1).Trim.Replace("'", "").Replace(Environment.NewLine, " ")
                                 GRows1(Row.Index).Item("modalitadiinvio") = ""

@@ -321,6 +321,7 @@ Public Class Posta
             F.TxtSMTPPort.Text = "1"
             CliccaCella(F.GridFE1, 2, 1)
             Assert.Equal("0", Campo("inviatoXlm", 1))
+            Assert.Equal(Campo("nomefilexlm", 1), F.GridFE1.Rows.Cast(Of DataGridViewRow).First(Function(R) R.Cells("id").Value = 1).Cells("nomefilexlm").Value)
             CliccaCella(F.GridFE1, 1, 3)
             Assert.NotEqual(Campo("nomefilexlm", 1), Campo("nomefilexlm", 3))
             F.Close()
