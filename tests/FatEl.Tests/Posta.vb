@@ -62,9 +62,12 @@ Public Class Posta
     End Sub
 
     ''' <summary>Clicks column Colonna of the grid row of document Id.</summary>
+    Private Shared Function Riga(Grid As DataGridView, Id As Integer) As DataGridViewRow
+        Return Grid.Rows.Cast(Of DataGridViewRow).First(Function(R) R.Cells("id").Value = Id)
+    End Function
+
     Private Shared Sub CliccaCella(Grid As DataGridView, Colonna As Integer, Id As Integer)
-        Dim Riga As DataGridViewRow = Grid.Rows.Cast(Of DataGridViewRow).First(Function(R) R.Cells("id").Value = Id)
-        Dim Cella As Rectangle = Grid.GetCellDisplayRectangle(Colonna, Riga.Index, False)
+        Dim Cella As Rectangle = Grid.GetCellDisplayRectangle(Colonna, Riga(Grid, Id).Index, False)
         Clicca(Grid, Cella.X + Cella.Width \ 2, Cella.Y + Cella.Height \ 2)
     End Sub
 
@@ -131,6 +134,13 @@ Public Class Posta
         F.CmdEsitoSpedizioni1.PerformClick()
     End Sub
 
+    ''' <summary>Document 4 generated from the command line, with a failed send on record.</summary>
+    Private Shared Sub Documento4NonInviato()
+        Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_ELPARAP SET valore = 'True' WHERE id = 14")
+        Ambiente.Esegui("GENERA", "AZI1", "DOC4")
+        Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_EL SET inviatoXlm = '0', percheesitoerr = 'Timeout' WHERE ditta = 1 AND id = 4")
+    End Sub
+
     Private Shared Function Campo(Colonna As String, Id As Integer) As String
         Return Ambiente.Valore("SELECT " & Colonna & " FROM FAT_EL WHERE id = " & Id)
     End Function
@@ -195,10 +205,8 @@ Public Class Posta
 
     <Fact>
     Public Sub ReinvioDaRigaDiComandoDopoUnInvioFallito()
-        Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_ELPARAP SET valore = 'True' WHERE id = 14")
-        Ambiente.Esegui("GENERA", "AZI1", "DOC4")
+        Documento4NonInviato()
         Dim Primo As String = Campo("nomefilexlm", 4)
-        Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_EL SET inviatoXlm = '0', percheesitoerr = 'Timeout' WHERE ditta = 1 AND id = 4")
         Ambiente.Esegui("INVIA", "AZI1", "DOC4")
         Assert.NotEqual(Primo, Campo("nomefilexlm", 4))
         Assert.Equal({Campo("nomefilexlm", 4)}, Messaggi("sdi01@pec.fatturapa.it").Single.Attachments.Select(Function(A) A.ContentType.Name))
@@ -206,9 +214,7 @@ Public Class Posta
 
     <Fact>
     Public Sub UnReinvioFallitoLasciaIlNomeDelFileRinominato()
-        Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_ELPARAP SET valore = 'True' WHERE id = 14")
-        Ambiente.Esegui("GENERA", "AZI1", "DOC4")
-        Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_EL SET inviatoXlm = '0', percheesitoerr = 'Timeout' WHERE ditta = 1 AND id = 4")
+        Documento4NonInviato()
         Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_ELPARAM SET pec_Porta = 1 WHERE id_ditta = 1")
         Ambiente.Esegui("INVIA", "AZI1", "DOC4")
         Assert.Equal("0", Campo("inviatoXlm", 4))
@@ -321,7 +327,7 @@ Public Class Posta
             F.TxtSMTPPort.Text = "1"
             CliccaCella(F.GridFE1, 2, 1)
             Assert.Equal("0", Campo("inviatoXlm", 1))
-            Assert.Equal(Campo("nomefilexlm", 1), F.GridFE1.Rows.Cast(Of DataGridViewRow).First(Function(R) R.Cells("id").Value = 1).Cells("nomefilexlm").Value)
+            Assert.Equal(Campo("nomefilexlm", 1), Riga(F.GridFE1, 1).Cells("nomefilexlm").Value)
             CliccaCella(F.GridFE1, 1, 3)
             Assert.NotEqual(Campo("nomefilexlm", 1), Campo("nomefilexlm", 3))
             F.Close()
