@@ -184,10 +184,16 @@ Public Class Fatture
         Dim Visualizza As New Classe_Automatismi(Classe_Automatismi.Automatismi.Visualizza, 1, {"2"})
         Assert.True(Visualizza.Connessione())
         Dim Html As String = ""
+        ' The answer may run while the viewer is still loading, so its own timer waits for the preview.
         Rispondi(Sub(V)
-                     Ambiente.Attendi(1500)
-                     Html = File.ReadAllText(Anteprima())
-                     V.Close()
+                     Dim Lettura As New Timer With {.Interval = 300}
+                     AddHandler Lettura.Tick, Sub()
+                                                  If Not File.Exists(Anteprima()) Then Exit Sub
+                                                  Lettura.Dispose()
+                                                  Html = File.ReadAllText(Anteprima())
+                                                  V.Close()
+                                              End Sub
+                     Lettura.Start()
                  End Sub)
         Visualizza.Automatismo()
         Assert.Contains("Delta Ufficio Snc", Html)

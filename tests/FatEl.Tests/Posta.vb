@@ -61,11 +61,11 @@ Public Class Posta
         Next
     End Sub
 
-    ''' <summary>Clicks column Colonna of the grid row of document Id.</summary>
     Private Shared Function Riga(Grid As DataGridView, Id As Integer) As DataGridViewRow
         Return Grid.Rows.Cast(Of DataGridViewRow).First(Function(R) R.Cells("id").Value = Id)
     End Function
 
+    ''' <summary>Clicks column Colonna of the grid row of document Id.</summary>
     Private Shared Sub CliccaCella(Grid As DataGridView, Colonna As Integer, Id As Integer)
         Dim Cella As Rectangle = Grid.GetCellDisplayRectangle(Colonna, Riga(Grid, Id).Index, False)
         Clicca(Grid, Cella.X + Cella.Width \ 2, Cella.Y + Cella.Height \ 2)
