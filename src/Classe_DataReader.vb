@@ -47,13 +47,16 @@ Public Class Classe_DataReader
     ''' </summary>
     Public Function Esegui(SQL As String, CN As SqlClient.SqlConnection) As Boolean
 
+        Dim CM As SqlClient.SqlCommand = Nothing
+        Dim SqlDR As SqlClient.SqlDataReader = Nothing
+
         Try
 
             Esegui = False
 
-            Dim CM As New SqlClient.SqlCommand(SQL, CN)
+            CM = New SqlClient.SqlCommand(SQL, CN)
 
-            Dim SqlDR As SqlClient.SqlDataReader = CM.ExecuteReader(CommandBehavior.CloseConnection)
+            SqlDR = CM.ExecuteReader(CommandBehavior.CloseConnection)
 
             DataReader = SqlDR
 
@@ -86,6 +89,14 @@ Public Class Classe_DataReader
         Catch ex As Exception
             Esegui = False
             ERRORE = ex.Message
+
+            If Not IsNothing(SqlDR) Then
+                SqlDR.Close()
+                SqlDR.Dispose()
+            End If
+            If Not IsNothing(CM) Then
+                CM.Dispose()
+            End If
 
             Debug.LOG("ERRORE: Classe_DataReader (Esegui) - " & ERRORE & " SQL = " & SQL)
         End Try
