@@ -59,12 +59,13 @@ Public Class Classe_FatturaXML
             End If
 
             myXslTrans.Load(Application.StartupPath + "\Archivio_XSL\" + FileXSL)
-            Dim myWriter As New System.IO.StreamWriter(Application.StartupPath + "\Archivio_XSL\" + FileHTML)
-            myArgsList.AddParam("r", "", "DatiDDT")
-            myArgsList.AddParam("DatiDDT", "", "posASWRELSTD")
-            myXslTrans.Transform(FileXML, myArgsList, myWriter)
-            myWriter.Flush()
-            myWriter.Close()
+            Using myWriter As New System.IO.StreamWriter(Application.StartupPath + "\Archivio_XSL\" + FileHTML)
+                myArgsList.AddParam("r", "", "DatiDDT")
+                myArgsList.AddParam("DatiDDT", "", "posASWRELSTD")
+                myXslTrans.Transform(FileXML, myArgsList, myWriter)
+                myWriter.Flush()
+                myWriter.Close()
+            End Using
 
             Return True
         Catch ex As Exception
@@ -87,10 +88,11 @@ Public Class Classe_FatturaXML
             End If
 
             myXslTrans.Load(Application.StartupPath + "\Archivio_XSL\" + FileXSL)
-            Dim myWriter As New System.IO.StreamWriter(Application.StartupPath + "\Archivio_XSL\" + FileHTML)
-            myXslTrans.Transform(FileXML, New System.Xml.Xsl.XsltArgumentList(), myWriter)
-            myWriter.Flush()
-            myWriter.Close()
+            Using myWriter As New System.IO.StreamWriter(Application.StartupPath + "\Archivio_XSL\" + FileHTML)
+                myXslTrans.Transform(FileXML, New System.Xml.Xsl.XsltArgumentList(), myWriter)
+                myWriter.Flush()
+                myWriter.Close()
+            End Using
 
             Return True
         Catch ex As Exception
@@ -1044,7 +1046,7 @@ Public Class Classe_FatturaXML
                 ' Length is measured after the 2-letter prefix, e.g. "IT01234567890" leaves 11
                 ' characters and passes.
                 If Denominazione(0).Substring(2).Length >= Lung_Min And Denominazione(0).Substring(2).Length <= Lung_Max Then
-                    If Not Denominazione(1).Length = 5 And Not CheckProgressivo(Denominazione(1)) Then
+                    If Not CheckProgressivo(Denominazione(1)) Then
                         Return False
                     Else
                         Return True
@@ -1060,7 +1062,7 @@ Public Class Classe_FatturaXML
     End Function
 
     Private Function CheckProgressivo(ByVal Progressivo As String) As Boolean
-        Dim pattern As String = "[A-Za-z0-9]*\w"
+        Dim pattern As String = "\A[A-Za-z0-9]{1,5}\z"
         Dim regex As New Text.RegularExpressions.Regex(pattern)
         Return Convert.ToBoolean(regex.Matches(Progressivo).Count)
     End Function
