@@ -164,6 +164,7 @@ Public Class Classe_Inoltro
                 DB.Close()
             End If
 
+            EmailTo.Clear()
             EmailTo.Add(Email(1))
             ' This replaces any subject loaded by Connessione.
             Subject = Email(2)
@@ -186,8 +187,8 @@ Public Class Classe_Inoltro
                     Dim Documenti As String() = IO.Directory.GetFiles(Application.StartupPath & "\PDF\" & DB("annoriferimento") & "\")
                     Dim DocPdf As String = ""
                     For i As Integer = 0 To Documenti.Length - 1
-                        ' Takes the first file whose name contains the id followed by " -".
-                        If Documenti(i).IndexOf(DB("IDDocumentoOligest") & " -") >= 0 Then
+                        ' Takes the first file whose name contains the id, not preceded by a digit, followed by " -".
+                        If System.Text.RegularExpressions.Regex.IsMatch(IO.Path.GetFileName(Documenti(i)), "(^|\D)" & System.Text.RegularExpressions.Regex.Escape(CStr(DB("IDDocumentoOligest"))) & " -") Then
                             DocPdf = Documenti(i)
                             Exit For
                         End If
