@@ -38,7 +38,7 @@ Public Class Classe_ZIP
                 ' A path without a dot makes LastIndexOf return -1, so Substring throws and the
                 ' method returns False.
                 ext = File.Substring(File.LastIndexOf("."))
-                NameZip = File.Replace(ext, ZipExtension)
+                NameZip = System.IO.Path.ChangeExtension(File, ZipExtension)
 
                 Modulo_Generale.Debug.LOG("Compressione del file " & File & " nello zip " & NameZip)
                 ' The empty archive path puts the file at the archive root, without its folders.
@@ -86,7 +86,7 @@ Public Class Classe_ZIP
                 For Each File As String In Files
                     Using oZip As New ZipFile()
                         ext = File.Substring(File.LastIndexOf("."))
-                        NameZip = File.Replace(ext, ZipExtension)
+                        NameZip = System.IO.Path.ChangeExtension(File, ZipExtension)
 
                         Modulo_Generale.Debug.LOG("Compressione del file " & File & " nello zip " & NameZip)
                         oZip.AddFile(File, "")
@@ -106,7 +106,7 @@ Public Class Classe_ZIP
                     ext = Files(0).Substring(Files(0).LastIndexOf("."))
                     ' A given name is trimmed and ".zip" is stripped before being appended again,
                     ' so "Fatture" and "Fatture.zip" both give "Fatture.zip".
-                    NameZip = CStr(IIf(Name = "", Files(0).Replace(ext, ZipExtension), Name.Trim.Replace(ZipExtension, "") & ZipExtension))
+                    NameZip = CStr(IIf(Name = "", System.IO.Path.ChangeExtension(Files(0), ZipExtension), Name.Trim.Replace(ZipExtension, "") & ZipExtension))
 
                     Modulo_Generale.Debug.LOG("Compressione dei file nello zip " & NameZip)
                     oZip.AddFiles(Files, "")
@@ -164,6 +164,7 @@ Public Class Classe_ZIP
 
                     If (DeleteFileAfterUnZip) Then
                         Modulo_Generale.Debug.LOG("Cancellazione del file " & File)
+                        zip.Dispose()
                         System.IO.File.Delete(File)
                     End If
                 End If
