@@ -35,7 +35,7 @@ Partial Public Class Frm_Principale
             ' With empty search text, IndexOf returns 0 on every text cell, so each key press just
             ' moves to the next visible row.
             Dim Ricerca As String = sender.Text.ToLowerInvariant
-            Dim RigaCorrente As Integer = GridFE.CurrentRow.Index
+            Dim RigaCorrente As Integer = If(GridFE.CurrentRow Is Nothing, -1, GridFE.CurrentRow.Index)
 
             '   **************************************************************************
             '   *** Procedura di ricerca nella documentopresente nella grid 
@@ -100,12 +100,13 @@ Partial Public Class Frm_Principale
 
         If TabelleInCaricamento Then Exit Sub
         Try
-            ' These locals hide the fields of the same name. They hold -1 for an empty grid and
-            ' are copied to the fields only when the reload goes to the background worker.
+            ' These locals hide the fields of the same name. They hold -1 for an empty grid, the
+            ' selection also for a grid with no selected row. They are copied to the fields only
+            ' when the reload goes to the background worker.
             Dim PrimaRiga As Integer = -1
             If GridFE1.Rows.Count > 0 Then PrimaRiga = GridFE1.FirstDisplayedScrollingRowIndex
             Dim RigaSelezionata As Integer = -1
-            If GridFE1.Rows.Count > 0 Then RigaSelezionata = GridFE1.SelectedRows(0).Index
+            If GridFE1.SelectedRows.Count > 0 Then RigaSelezionata = GridFE1.SelectedRows(0).Index
 
             SfondoBloccato(Me, True, 0, "Reset filtri e ricarica dati della griglia")
             Debug.LOG("Aggiornamento dei dati della grid di spedizione richiesto dall'operatore")
@@ -168,8 +169,8 @@ Partial Public Class Frm_Principale
                 Exit Sub
             End If
 
-            GridFE1.Rows(RigaSelezionata).Selected = True
-            GridFE1.FirstDisplayedScrollingRowIndex = PrimaRiga
+            If RigaSelezionata >= 0 AndAlso RigaSelezionata < GridFE1.Rows.Count Then GridFE1.Rows(RigaSelezionata).Selected = True
+            If PrimaRiga >= 0 AndAlso PrimaRiga < GridFE1.Rows.Count Then GridFE1.FirstDisplayedScrollingRowIndex = PrimaRiga
 
         Catch ex As Exception
             Debug.LOG("ERRORE CmdAggiornaSpedizioni_Click -" & ex.Message)
@@ -184,7 +185,7 @@ Partial Public Class Frm_Principale
             Dim PrimaRiga As Integer = -1
             If GridFE2.Rows.Count > 0 Then PrimaRiga = GridFE2.FirstDisplayedScrollingRowIndex
             Dim RigaSelezionata As Integer = -1
-            If GridFE2.Rows.Count > 0 Then RigaSelezionata = GridFE2.SelectedRows(0).Index
+            If GridFE2.SelectedRows.Count > 0 Then RigaSelezionata = GridFE2.SelectedRows(0).Index
 
             SfondoBloccato(Me, True, 0, "Reset filtri e ricarica dati della griglia")
             Debug.LOG("Aggiornamento dei dati della grid di spedizione richiesto dall'operatore")
@@ -231,8 +232,8 @@ Partial Public Class Frm_Principale
                 Exit Sub
             End If
 
-            GridFE2.Rows(RigaSelezionata).Selected = True
-            GridFE2.FirstDisplayedScrollingRowIndex = PrimaRiga
+            If RigaSelezionata >= 0 AndAlso RigaSelezionata < GridFE2.Rows.Count Then GridFE2.Rows(RigaSelezionata).Selected = True
+            If PrimaRiga >= 0 AndAlso PrimaRiga < GridFE2.Rows.Count Then GridFE2.FirstDisplayedScrollingRowIndex = PrimaRiga
 
         Catch ex As Exception
             Debug.LOG("ERRORE CmdAggiornaRicezioni_Click -" & ex.Message)
