@@ -122,6 +122,7 @@ Partial Public Class Frm_Principale
                                 ' so it can be written again.
                                 If File.Exists(CartellaRicezione & AnAttachedFile.Name) AndAlso Filetrovati(0).Length <> AnAttachedFile.ContentStream.Length Then
                                     File.Delete(CartellaRicezione & AnAttachedFile.Name)
+                                    Filetrovati = DirectoryRIC.GetFiles(AnAttachedFile.Name, SearchOption.AllDirectories)
                                 End If
 
                                 If CheckEstensioni(AnAttachedFile.Name).ToLower = "zip" Then
@@ -140,6 +141,7 @@ Partial Public Class Frm_Principale
                                     End If
 
                                     ZipObj = Nothing
+                                    Continue For
 
                                 ElseIf CheckEstensioni(AnAttachedFile.Name).ToLower = "p7m" Then
 
@@ -357,7 +359,8 @@ Partial Public Class Frm_Principale
 
         If sender Is MenuCopiaCella Then
             ' MouseX/MouseY hold where the menu was opened. Only text-box columns are copied.
-            If Grid1.Columns(Grid1.HitTest(MouseX, MouseY).ColumnIndex).CellType Is GetType(DataGridViewTextBoxCell) Then Clipboard.SetText(Grid1.Rows(Grid1.HitTest(MouseX, MouseY).RowIndex).Cells(Grid1.HitTest(MouseX, MouseY).ColumnIndex).Value)
+            Dim Hit As DataGridView.HitTestInfo = Grid1.HitTest(MouseX, MouseY)
+            If Hit.ColumnIndex >= 0 AndAlso Hit.RowIndex >= 0 AndAlso Grid1.Columns(Hit.ColumnIndex).CellType Is GetType(DataGridViewTextBoxCell) AndAlso Not String.IsNullOrEmpty(Convert.ToString(Grid1.Rows(Hit.RowIndex).Cells(Hit.ColumnIndex).Value)) Then Clipboard.SetText(Convert.ToString(Grid1.Rows(Hit.RowIndex).Cells(Hit.ColumnIndex).Value))
         Else
             Dim VLinneaCSV As String = ""
             For Each ACellInTheRow As DataGridViewCell In Grid1.Rows(Grid1.HitTest(MouseX, MouseY).RowIndex).Cells
