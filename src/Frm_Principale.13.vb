@@ -205,16 +205,19 @@ Partial Public Class Frm_Principale
         If (sender Is GridFE1 AndAlso (e.ColumnIndex < 5 Or e.ColumnIndex = 18)) Or (sender Is GridFE2 AndAlso (e.ColumnIndex < 2 Or e.ColumnIndex = 9)) Then
             ' The border is drawn straight on the grid outside Paint, so the next repaint of the
             ' cell removes it.
-            Dim g As Graphics = sender.creategraphics()
-            Dim rc As Rectangle = sender.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True)
-            Dim TonalitaI As Color
-            ' On the selected row the border takes the row's own back colour, default on even rows
-            ' and alternating on odd ones; on other rows it is near-black.
-            TonalitaI = IIf(sender.SelectedRows.Count > 0 AndAlso sender.SelectedRows(0).Index = e.RowIndex, IIf(e.RowIndex Mod 2 = 0, sender.DefaultCellStyle.BackColor, sender.AlternatingRowsDefaultCellStyle.BackColor), Color.FromArgb(5, 5, 5))
-            ' Shrinking by 2 keeps the rectangle, which DrawRectangle makes one pixel wider and
-            ' taller, inside the cell borders.
-            rc.Size = New Size(rc.Width - 2, rc.Height - 2)
-            g.DrawRectangle(New Pen(TonalitaI), rc)
+            Using g As Graphics = sender.creategraphics()
+                Dim rc As Rectangle = sender.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True)
+                Dim TonalitaI As Color
+                ' On the selected row the border takes the row's own back colour, default on even
+                ' rows and alternating on odd ones; on other rows it is near-black.
+                TonalitaI = IIf(sender.SelectedRows.Count > 0 AndAlso sender.SelectedRows(0).Index = e.RowIndex, IIf(e.RowIndex Mod 2 = 0, sender.DefaultCellStyle.BackColor, sender.AlternatingRowsDefaultCellStyle.BackColor), Color.FromArgb(5, 5, 5))
+                ' Shrinking by 2 keeps the rectangle, which DrawRectangle makes one pixel wider
+                ' and taller, inside the cell borders.
+                rc.Size = New Size(rc.Width - 2, rc.Height - 2)
+                Using p As New Pen(TonalitaI)
+                    g.DrawRectangle(p, rc)
+                End Using
+            End Using
         End If
     End Sub
     Private Sub GridFE1_CellMouseMove(ByVal sender As Object, ByVal e As DataGridViewCellMouseEventArgs) Handles GridFE1.CellMouseMove
