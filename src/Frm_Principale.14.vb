@@ -128,11 +128,11 @@ Partial Public Class Frm_Principale
                                         Dim A As New Classe_FatturaXML
 
                                         'Setta il nuovo file da visualizzare con l'ultimo XSL selezionato
-                                        Me.XmlViewer.DataFilePath = PercorsoSottocartella & objFile(0).Name
+                                        Me.XmlViewer.DataFilePath = objFile(0).FullName
                                         ' The conversion must finish before Navigate, which opens
                                         ' the resulting HTML from Archivio_XSL under the startup
                                         ' folder.
-                                        A.ConvertXML_XSL("work_assosoftware.xsl", PercorsoSottocartella & objFile(0).Name, NomefileTemp)
+                                        A.ConvertXML_XSL("work_assosoftware.xsl", objFile(0).FullName, NomefileTemp)
                                         XSLViewer.Navigate(New Uri(Application.StartupPath & "\Archivio_XSL\" & NomefileTemp))
                                         XSLViewer.Refresh()
 
@@ -172,7 +172,7 @@ Partial Public Class Frm_Principale
                                     Dim Aheigth As Integer = TabSpedizione.Height
                                     Dim Awidth As Integer = TabSpedizione.Width - 2
                                     SfondoBloccato(Me, True, 200, "Analisi degli errori del file XML")
-                                    XmlTreeView.LoadXmlDocument = PercorsoSottocartella & objFile(0).Name
+                                    XmlTreeView.LoadXmlDocument = objFile(0).FullName
                                     PanelINFO.Parent = TabSpedizione
                                     PanelINFO.Visible = True
                                     PanelINFO.Bounds = New Rectangle(0, 0, Awidth, Aheigth)
@@ -272,7 +272,7 @@ Partial Public Class Frm_Principale
                                 If objFile.GetLength(0) > 0 Then
                                     'Carico il documento e controllo se ha il tag associato di stilesheet di Assoftware (che non è corretto)
                                     Dim doc As XmlDocument = New XmlDocument()
-                                    doc.Load(PercorsoSottocartella & NomefileXML)
+                                    doc.Load(objFile(0).FullName)
                                     Dim nodeList As XmlNodeList = doc.ChildNodes
                                     For Each nodo As XmlNode In nodeList
                                         If nodo.Name = "xml-stylesheet" Then
@@ -281,7 +281,7 @@ Partial Public Class Frm_Principale
                                             ' back to the same path before the preview is built.
                                             ' Only the first such instruction is removed.
                                             doc.RemoveChild(nodo)
-                                            doc.Save(PercorsoSottocartella & NomefileXML)
+                                            doc.Save(objFile(0).FullName)
                                             ' The loop must stop here, since the node was just
                                             ' removed from the collection being enumerated.
                                             Exit For
@@ -319,8 +319,8 @@ Partial Public Class Frm_Principale
                                     Dim Awidth As Integer = TabRicezione.Width - 2
 
                                     'Setta il nuovo file da visualizzare con l'ultimo XSL selezionato
-                                    Me.XmlViewer.DataFilePath = PercorsoSottocartella & objFile(0).Name
-                                    A.ConvertXML_XSL("work_assosoftware.xsl", PercorsoSottocartella & objFile(0).Name, NomefileTemp)
+                                    Me.XmlViewer.DataFilePath = objFile(0).FullName
+                                    A.ConvertXML_XSL("work_assosoftware.xsl", objFile(0).FullName, NomefileTemp)
                                     XSLViewer.Navigate(New Uri(Application.StartupPath & "\Archivio_XSL\" & NomefileTemp))
                                     XSLViewer.Refresh()
                                     ' The log panel is never shown for received invoices.
