@@ -34,7 +34,9 @@ Partial Public Class Frm_Principale
         Cell.Y += 1
         Cell.Width = 4
         Cell.Height -= 2
-        e.Graphics.FillRectangle(New SolidBrush(GridColor), Cell)
+        Using Pennello As New SolidBrush(GridColor)
+            e.Graphics.FillRectangle(Pennello, Cell)
+        End Using
     End Sub
 
     Private Sub Grids_Scroll(sender As Object, e As ScrollEventArgs) Handles GridFE1.Scroll, GridFE2.Scroll
@@ -411,7 +413,7 @@ Partial Public Class Frm_Principale
                 Dim CodiceFiscale As String = IIf(ClientiFE.Item(i)("pivadestinatario").Trim = "", ClientiFE.Item(i)("cfisdestinatario").Trim, ClientiFE.Item(i)("pivadestinatario").Trim)
                 ' A name already in the list is not added again, so the first of equal names is
                 ' kept.
-                If LsvClienti.FindItemWithText(Cliente, True, 0) Is Nothing Then
+                If LsvClienti.FindItemWithText(Cliente, False, 0, False) Is Nothing Then
                     LsvClienti.Items.Add(Cliente)
                     LsvClienti.Items.Item(LsvClienti.Items.Count - 1).SubItems.Add(CodiceFiscale)
                     LsvClienti.Items.Item(LsvClienti.Items.Count - 1).Tag = CodiceFiscale
