@@ -57,8 +57,8 @@ Partial Public Class Frm_Principale
 
                         ' Duplicates are checked by name only. A supplier that appears on several
                         ' rows keeps the identifier from the first row in sort order. This
-                        ' overload searches by prefix and also looks in subitems.
-                        If LsvFornitori.FindItemWithText(Mittente, True, 0) Is Nothing Then
+                        ' overload matches the whole name, ignoring case, and not subitems.
+                        If LsvFornitori.FindItemWithText(Mittente, False, 0, False) Is Nothing Then
                             LsvFornitori.Items.Add(Mittente)
                             LsvFornitori.Items(LsvFornitori.Items.Count - 1).SubItems.Add(PartitaIva)
                             ' Tag carries the same identifier as the subitem.
