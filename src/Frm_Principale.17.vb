@@ -96,7 +96,7 @@ Partial Public Class Frm_Principale
                         ' The upper bound is the day after the chosen end, or after DtpDa1 alone
                         ' for a single day, so times later in the last day still match. Dates go
                         ' into the filter as #yyyy/MM/dd# literals.
-                        Fltr = "(datafe >= #" & DtpDa1.Value.ToString("yyyy/MM/dd") & "# AND datafe <= #" &
+                        Fltr = "(datafe >= #" & DtpDa1.Value.ToString("yyyy/MM/dd") & "# AND datafe < #" &
                             IIf(RbtPeriodo2.Checked, DtpDa1.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA1.Value.AddDays(1).ToString("yyyy/MM/dd")) & "#)"
                     Case 10 'solo tipidoc
                         Modulo_Generale.Debug.LOG("Filtra per " & FltrDesc)
@@ -108,7 +108,7 @@ Partial Public Class Frm_Principale
                         Modulo_Generale.Debug.LOG("Filtra per " & FltrDesc & " + " & IIf(RbtPeriodo2.Checked, "il giorno " & PeriodoArray.Split(",")(0), "il periodo " & PeriodoArray.Split(",")(0) & " - " & PeriodoArray.Split(",")(1)))
                         FiltroSedeArray.Add(IIf(RbtPeriodo2.Checked, "Giorno " & PeriodoArray.Split(",")(0), "Periodo (" & PeriodoArray.Split(",")(0) & "-" & PeriodoArray.Split(",")(1) & ")"))
 
-                        Fltr = "(tipodoc IN ('" & Join(ListTipoDoc.ToArray, "', '") & "')" & IIf(NTipoDocAFE = 1, " OR (tipodoc LIKE '%%' AND AutoFatturaFE = True))", ")") & " AND (datafe >= #" & DtpDa1.Value.ToString("yyyy/MM/dd") & "# AND datafe <= #" &
+                        Fltr = "(tipodoc IN ('" & Join(ListTipoDoc.ToArray, "', '") & "')" & IIf(NTipoDocAFE = 1, " OR (tipodoc LIKE '%%' AND AutoFatturaFE = True))", ")") & " AND (datafe >= #" & DtpDa1.Value.ToString("yyyy/MM/dd") & "# AND datafe < #" &
                             IIf(RbtPeriodo2.Checked, DtpDa1.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA1.Value.AddDays(1).ToString("yyyy/MM/dd")) & "#)"
                     Case 100 'solo esito
                         Modulo_Generale.Debug.LOG("Filtra per " & FltrDesc)
@@ -117,7 +117,7 @@ Partial Public Class Frm_Principale
                         Modulo_Generale.Debug.LOG("Filtra per " & FltrDesc & " + " & IIf(RbtPeriodo2.Checked, "il giorno " & PeriodoArray.Split(",")(0), "il periodo " & PeriodoArray.Split(",")(0) & " - " & PeriodoArray.Split(",")(1)))
                         FiltroSedeArray.Add(IIf(RbtPeriodo2.Checked, "Giorno " & PeriodoArray.Split(",")(0), "Periodo (" & PeriodoArray.Split(",")(0) & "-" & PeriodoArray.Split(",")(1) & ")"))
 
-                        Fltr = "(Esito IN ('" & Join(ListEsito.ToArray, "', '") & "')) AND (datafe >= #" & DtpDa1.Value.ToString("yyyy/MM/dd") & "# AND datafe <= #" &
+                        Fltr = "(Esito IN ('" & Join(ListEsito.ToArray, "', '") & "')) AND (datafe >= #" & DtpDa1.Value.ToString("yyyy/MM/dd") & "# AND datafe < #" &
                             IIf(RbtPeriodo2.Checked, DtpDa1.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA1.Value.AddDays(1).ToString("yyyy/MM/dd")) & "#)"
                     Case 110 'tipidoc + esito
                         Modulo_Generale.Debug.LOG("Filtra per " & FltrDesc)
@@ -126,7 +126,7 @@ Partial Public Class Frm_Principale
                         Modulo_Generale.Debug.LOG("Filtra per " & FltrDesc & " + " & IIf(RbtPeriodo2.Checked, "il giorno " & PeriodoArray.Split(",")(0), "il periodo " & PeriodoArray.Split(",")(0) & " - " & PeriodoArray.Split(",")(1)))
                         FiltroSedeArray.Add(IIf(RbtPeriodo2.Checked, "Giorno " & PeriodoArray.Split(",")(0), "Periodo (" & PeriodoArray.Split(",")(0) & "-" & PeriodoArray.Split(",")(1) & ")"))
 
-                        Fltr = "(tipodoc IN ('" & Join(ListTipoDoc.ToArray, "', '") & "')" & IIf(NTipoDocAFE = 1, " OR (tipodoc LIKE '%%' AND AutoFatturaFE = True))", ")") & " AND (Esito IN ('" & Join(ListEsito.ToArray, "', '") & "')) AND (datafe >= #" & DtpDa1.Value.ToString("yyyy/MM/dd") & "# AND datafe <= #" &
+                        Fltr = "(tipodoc IN ('" & Join(ListTipoDoc.ToArray, "', '") & "')" & IIf(NTipoDocAFE = 1, " OR (tipodoc LIKE '%%' AND AutoFatturaFE = True))", ")") & " AND (Esito IN ('" & Join(ListEsito.ToArray, "', '") & "')) AND (datafe >= #" & DtpDa1.Value.ToString("yyyy/MM/dd") & "# AND datafe < #" &
                             IIf(RbtPeriodo2.Checked, DtpDa1.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA1.Value.AddDays(1).ToString("yyyy/MM/dd")) & "#)"
                     ' All customer cases start from the customer condition, and the other
                     ' conditions are appended with AND.
@@ -150,7 +150,7 @@ Partial Public Class Frm_Principale
                                 Modulo_Generale.Debug.LOG("Filtra per " & FltrDesc & " + " & IIf(RbtPeriodo2.Checked, "il giorno " & PeriodoArray.Split(",")(0), "il periodo " & PeriodoArray.Split(",")(0) & " - " & PeriodoArray.Split(",")(1)))
                                 FiltroSedeArray.Add(IIf(RbtPeriodo2.Checked, "Giorno " & PeriodoArray.Split(",")(0), "Periodo (" & PeriodoArray.Split(",")(0) & "-" & PeriodoArray.Split(",")(1) & ")"))
 
-                                Fltr &= " AND (datafe >= #" & DtpDa1.Value.ToString("yyyy/MM/dd") & "# AND datafe <= #" & IIf(RbtPeriodo2.Checked, DtpDa1.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA1.Value.AddDays(1).ToString("yyyy/MM/dd")) & "#)"
+                                Fltr &= " AND (datafe >= #" & DtpDa1.Value.ToString("yyyy/MM/dd") & "# AND datafe < #" & IIf(RbtPeriodo2.Checked, DtpDa1.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA1.Value.AddDays(1).ToString("yyyy/MM/dd")) & "#)"
                             Case 1010 'clienti + tipodoc
                                 Modulo_Generale.Debug.LOG("Filtra per " & FltrDesc)
 
@@ -159,7 +159,7 @@ Partial Public Class Frm_Principale
                                 Modulo_Generale.Debug.LOG("Filtra per " & FltrDesc & " + " & IIf(RbtPeriodo2.Checked, "il giorno " & PeriodoArray.Split(",")(0), "il periodo " & PeriodoArray.Split(",")(0) & " - " & PeriodoArray.Split(",")(1)))
                                 FiltroSedeArray.Add(IIf(RbtPeriodo2.Checked, "Giorno " & PeriodoArray.Split(",")(0), "Periodo (" & PeriodoArray.Split(",")(0) & "-" & PeriodoArray.Split(",")(1) & ")"))
 
-                                Fltr &= " AND (tipodoc IN ('" & Join(ListTipoDoc.ToArray, "', '") & "')" & IIf(NTipoDocAFE = 1, " OR (tipodoc LIKE '%%' AND AutoFatturaFE = True))", ")") & " AND (datafe >= #" & DtpDa1.Value.ToString("yyyy/MM/dd") & "# AND datafe <= #" & IIf(RbtPeriodo2.Checked, DtpDa1.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA1.Value.AddDays(1).ToString("yyyy/MM/dd")) & "#)"
+                                Fltr &= " AND (tipodoc IN ('" & Join(ListTipoDoc.ToArray, "', '") & "')" & IIf(NTipoDocAFE = 1, " OR (tipodoc LIKE '%%' AND AutoFatturaFE = True))", ")") & " AND (datafe >= #" & DtpDa1.Value.ToString("yyyy/MM/dd") & "# AND datafe < #" & IIf(RbtPeriodo2.Checked, DtpDa1.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA1.Value.AddDays(1).ToString("yyyy/MM/dd")) & "#)"
                             Case 1100 'clienti + esito
                                 Modulo_Generale.Debug.LOG("Filtra per " & FltrDesc)
                                 Fltr &= " AND (Esito IN ('" & Join(ListEsito.ToArray, "', '") & "'))"
@@ -167,7 +167,7 @@ Partial Public Class Frm_Principale
                                 Modulo_Generale.Debug.LOG("Filtra per " & FltrDesc & " + " & IIf(RbtPeriodo2.Checked, "il giorno " & PeriodoArray.Split(",")(0), "il periodo " & PeriodoArray.Split(",")(0) & " - " & PeriodoArray.Split(",")(1)))
                                 FiltroSedeArray.Add(IIf(RbtPeriodo2.Checked, "Giorno " & PeriodoArray.Split(",")(0), "Periodo (" & PeriodoArray.Split(",")(0) & "-" & PeriodoArray.Split(",")(1) & ")"))
 
-                                Fltr &= " AND (Esito IN ('" & Join(ListEsito.ToArray, "', '") & "')) AND (datafe >= #" & DtpDa1.Value.ToString("yyyy/MM/dd") & "# AND datafe <= #" & IIf(RbtPeriodo2.Checked, DtpDa1.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA1.Value.AddDays(1).ToString("yyyy/MM/dd")) & "#)"
+                                Fltr &= " AND (Esito IN ('" & Join(ListEsito.ToArray, "', '") & "')) AND (datafe >= #" & DtpDa1.Value.ToString("yyyy/MM/dd") & "# AND datafe < #" & IIf(RbtPeriodo2.Checked, DtpDa1.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA1.Value.AddDays(1).ToString("yyyy/MM/dd")) & "#)"
                             Case 1110 'clienti + tipidoc + esito
                                 Modulo_Generale.Debug.LOG("Filtra per " & FltrDesc)
                                 Fltr &= " AND (Esito IN ('" & Join(ListEsito.ToArray, "', '") & "')) AND (tipodoc IN ('" & Join(ListTipoDoc.ToArray, "', '") & "')" & IIf(NTipoDocAFE = 1, " OR (tipodoc LIKE '%%' AND AutoFatturaFE = True))", ")")
@@ -177,7 +177,7 @@ Partial Public Class Frm_Principale
 
                                 Fltr &= " AND (tipodoc IN ('" & Join(ListTipoDoc.ToArray, "', '") & "')" & IIf(NTipoDocAFE = 1, " OR (tipodoc LIKE '%%' AND AutoFatturaFE = 
                                         True))", ")") & " AND (Esito IN ('" & Join(ListEsito.ToArray, "', '") & "')) AND (datafe >= #" & DtpDa1.Value.ToString("yyyy/MM/dd") & "# AND 
-                                        datafe <= #" & IIf(RbtPeriodo2.Checked, DtpDa1.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA1.Value.AddDays(1).ToString("yyyy/MM/dd")) & 
+                                        datafe < #" & IIf(RbtPeriodo2.Checked, DtpDa1.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA1.Value.AddDays(1).ToString("yyyy/MM/dd")) & 
 "#)"
                         End Select
 
