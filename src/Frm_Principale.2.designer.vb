@@ -608,8 +608,8 @@ Partial Class Frm_Principale
         Me.TxtSFTPPort.Name = "TxtSFTPPort"
         Me.TxtSFTPPort.Size = New System.Drawing.Size(45, 21)
         Me.TxtSFTPPort.TabIndex = 3
-        Me.TxtSFTPPort.Tag = "21"
-        Me.TxtSFTPPort.Text = "21"
+        Me.TxtSFTPPort.Tag = "22"
+        Me.TxtSFTPPort.Text = "22"
         Me.TxtSFTPPort.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.ToolTip.SetToolTip(Me.TxtSFTPPort, "Porta server SFTP")
         '
