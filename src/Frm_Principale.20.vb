@@ -51,6 +51,7 @@ Partial Public Class Frm_Principale
             Dim PathFile As String = SetPercorso(TxtPathSentXML.Text, Cartella.Spedizione)
             Dim Ditta As Integer = CboAzienda.SelectedItem.Value
             Dim FileZip As New List(Of String)
+            Dim ProgressiviRinominati As Integer = 0
 
             ' The sender address is added as a second recipient only when the box shows real text,
             ' not its Tag.
@@ -99,7 +100,8 @@ Partial Public Class Frm_Principale
                     If GridRow.Cells("BtnEsito").Tag = 5 Then
                         Dim XMLDoc As New Xml.XmlDocument
                         Dim FatturaXML As New Classe_FatturaXML
-                        Dim NewProgressivo As Long = Val(LeggiParametro(15, False))
+                        Dim NewProgressivo As Long = Val(LeggiParametro(15, False)) + ProgressiviRinominati
+                        ProgressiviRinominati += 1
                         ' Only the text before the first underscore is kept. For example,
                         ' "IT01234567890_00001.xml" becomes "IT01234567890_" plus the encoded
                         ' progressive plus ".xml".
@@ -137,6 +139,8 @@ Partial Public Class Frm_Principale
                         If Not System.IO.File.Exists(FilePath.Replace(".xml", ".zip")) Then
                             If Classe_Zip1.Zip(FilePath, False) Then
                                 FileZip.Add(FilePath)
+                            Else
+                                FileInviati(FileInviati.Count - 1) = False
                             End If
                         Else
                             FileZip.Add(FilePath)
@@ -158,10 +162,9 @@ Partial Public Class Frm_Principale
             If FileZip.Count > 0 Then
 
                 Dim ZipCreato As Boolean = False
-                ' FileXML is the same list object as FileZip, not a copy. The in-place replacement
-                ' in the separate-zip branch changes it too, while the reassignment in the
-                ' single-zip branch leaves it holding the XML paths.
-                Dim FileXML As List(Of String) = FileZip
+                ' FileXML is a copy of FileZip, so it keeps holding the XML paths after either zip
+                ' branch changes the attachments.
+                Dim FileXML As New List(Of String)(FileZip)
                 Dim Sql As String = ""
                 Dim FileZipUnico As String = ""
                 Dim EsitoInvio As String = ""
@@ -196,12 +199,12 @@ Partial Public Class Frm_Principale
                         FileInviatiPerPEC = "esitoZip = 'Errore', "
                         EsitoZip = "0"
                         Debug.LOG("ERRORE InviaFileXML -Errore nella creazione di uno dei file Zip; uno o più file non sono stati trovati nel percorso specificato")
-                        Sql = "UPDATE FAT_EL SET inviatoXlm = '0', esitoZip = 'Errore', " &
-                       "nomedelfilezip = '', percheesitoerr = '" &
-                       "Errore nella creazione del file REPLACE(NomefileXlm, '.xml', '.zip'); uno o più file non sono stati trovati nel percorso specificato" &
-                       "', modalitadiinvio = '', " & FileInviatiPerPEC &
+                        Sql = "UPDATE FAT_EL SET inviatoXlm = '0', " & FileInviatiPerPEC &
+                       "percheesitoerr = " &
+                       "'Errore nella creazione del file ' + REPLACE(NomefileXlm, '.xml', '.zip') + '; uno o più file non sono stati trovati nel percorso specificato'" &
+                       ", modalitadiinvio = '', " &
                        "nomedelfilezip = '', log_invio = @File WHERE ditta = " & Ditta.ToString & " AND id IN (" & ElencoIDs & ")"
-                        If Not ConnDB.EseguiQuerySenzaRisultato(Sql, Nothing, Nothing, Nothing) Then
+                        If Not ConnDB.EseguiQuerySenzaRisultato(Sql, Nothing, New Classe_SQL.Parametro("@File", New Byte(-1) {}), Nothing) Then
                             SfondoBloccato(Me, True, 2000, "ERRORE di salvataggio dati nel database")
                             Debug.LOG("ERRORE InviaFileXML -Errore nella query : " & Sql)
                         End If
@@ -224,6 +227,7 @@ Partial Public Class Frm_Principale
                         SfondoBloccato(Me, True, 1000, "Creazione del file zip unico completato")
 
                         FileInviatiPerPEC = "esitoZip = 'OK', "
+                        EsitoZip = "1"
 
                         ZipCreato = True
 
@@ -231,12 +235,12 @@ Partial Public Class Frm_Principale
                         SfondoBloccato(Me, True, 2000, "ERRORE in fase creazione del file zip")
                         FileInviatiPerPEC = "esitoZip = 'Errore', "
                         Debug.LOG("ERRORE InviaFileXML -Errore nella creazione del file " & FileZip(0).Replace(".xml", ".zip") & "; uno o più file non sono stati trovati nel percorso specificato")
-                        Sql = "UPDATE FAT_EL SET inviatoXlm = '0', esitoZip = 'Errore', " &
-                            "nomedelfilezip = '', percheesitoerr = '" &
+                        Sql = "UPDATE FAT_EL SET inviatoXlm = '0', " & FileInviatiPerPEC &
+                            "percheesitoerr = '" &
                             "Errore nella creazione del file " & FileZip(0).Replace(".xml", ".zip").Replace("'", "''") & "; uno o più file non sono stati trovati nel percorso specificato" &
-                            "', modalitadiinvio = '', " & FileInviatiPerPEC &
+                            "', modalitadiinvio = '', " &
                             "nomedelfilezip = '', log_invio = @File WHERE ditta = " & Ditta.ToString & " AND id IN (" & ElencoIDs & ")"
-                        If Not ConnDB.EseguiQuerySenzaRisultato(Sql, Nothing, Nothing, Nothing) Then
+                        If Not ConnDB.EseguiQuerySenzaRisultato(Sql, Nothing, New Classe_SQL.Parametro("@File", New Byte(-1) {}), Nothing) Then
                             SfondoBloccato(Me, True, 2000, "ERRORE di salvataggio dati nel database")
                             Debug.LOG("ERRORE InviaFileXML -Errore nella query : " & Sql)
                         End If
@@ -301,8 +305,9 @@ Partial Public Class Frm_Principale
                             Dim HeightImage As Integer = GridFE1.RowTemplate.Height
                             Dim EsitoImmagine As Image
                             ' In single-zip mode FileZip holds only the one zip, so index 0 is
-                            ' used for every row.
-                            Dim Y As Integer = IIf(ChkZipUnico.Checked, 0, X)
+                            ' used for every row. Otherwise it holds the files of the rows sent,
+                            ' so the index counts the rows sent before this one.
+                            Dim Y As Integer = IIf(ChkZipUnico.Checked, 0, FileInviati.Take(X).Count(Function(f) f))
                             Dim IndiceOF As Integer = HeaderFE.Find({Ditta, IDs(X)})
 
                             ' The send counter is advanced for rows being resent (Tag 5), whose file
@@ -463,8 +468,11 @@ Partial Public Class Frm_Principale
         Catch ex As Exception
 
             ' Any exception from the file, grid or database steps ends here. The cleanup after the
-            ' loop is skipped on this path, so LogSpedizione.txt can remain and be appended to by
-            ' the next send.
+            ' loop is skipped on this path, so LogSpedizione.txt is deleted here before the next
+            ' send.
+            If System.IO.File.Exists(Application.StartupPath & "\LogSpedizione.txt") Then
+                System.IO.File.Delete(Application.StartupPath & "\LogSpedizione.txt")
+            End If
             Debug.LOG("ERRORE InviaFileXML -" & ex.Message)
             SfondoBloccato(Me, False, 0, "Caricamento in corso ...") ' Sfondo
             Return False

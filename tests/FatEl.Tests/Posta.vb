@@ -192,6 +192,21 @@ Public Class Posta
     End Sub
 
     <Fact>
+    Public Sub IDocumentiSpuntatiGiaInviatiSonoSaltati()
+        Using F As Frm_Principale = Apri()
+            F.RD1.Checked = True
+            CliccaCella(F.GridFE1, 1, 4)
+            For Each Id As Integer In {2, 4}
+                CliccaCella(F.GridFE1, 0, Id)
+            Next
+            F.CmdInviaXML.PerformClick()
+            Assert.Equal("1", Campo("inviatoXlm", 4))
+            Assert.Equal({Campo("nomefilexlm", 4)}, Messaggi("sdi01@pec.fatturapa.it").Single.Attachments.Select(Function(A) A.ContentType.Name))
+            F.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InvioDaRigaDiComando()
         ' Impostazioni PEC già verificate con la prova email
         Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_ELPARAP SET valore = 'True' WHERE id = 14")
