@@ -96,9 +96,10 @@ Partial Public Class Frm_Principale
                 Dim SelEnd As Integer = Me.SelectionStart + Me.SelectionLength
                 Me.Text = Me.Text.Substring(0, SelStart) & Clipboard.GetText(TextDataFormat.Text) & Me.Text.Substring(SelEnd)
                 SelStart = SelStart + Clipboard.GetText(TextDataFormat.Text).Length
+            Else
+                MyBase.WndProc(m)                                                                    'richiama il controllo precedente
             End If
-            MyBase.WndProc(m)                                                                        'richiama il controllo precedente
-            ' SelectionStart is set after the base handler runs. It is 0 whenever the splice above
+            ' SelectionStart is set after the paste is handled. It is 0 whenever the splice above
             ' was skipped, such as an empty box or fully selected text.
             If m.Msg = WM_PASTE Then Me.SelectionStart = SelStart
         End Sub
@@ -329,10 +330,10 @@ Partial Public Class Frm_Principale
 
                 System.Windows.Forms.ComboBoxRenderer.DrawDropDownButton(mapGraphics, dropDownRect, State)                        'Disegna il pulsante drop-down
 
-                mapGraphics.Dispose()                                                                                           'libera le risorse
-                BrushFont.Dispose()
-                BrushBackColor.Dispose()
             Catch
+            Finally
+                mapGraphics.Dispose()                                                                                           'libera le risorse
+                If BrushBackColor IsNot Nothing Then BrushBackColor.Dispose()
             End Try
         End Sub
 
@@ -369,6 +370,8 @@ Partial Public Class Frm_Principale
                         ' coordinates again.
                         g.ResetTransform()
                         ColorFreccia.Dispose()
+                        ButtonPath.Dispose()
+                        lineaNeraPen.Dispose()
                     End Using
                 End Using
             End If
@@ -448,7 +451,7 @@ Partial Public Class Frm_Principale
                 If Me._ShowDisabledText Then                                                                                                'pulsante disabilitato
                     ButtonRenderer.DrawButton(graphics, adjustedButtonBounds, Windows.Forms.VisualStyles.PushButtonState.Disabled)              'Disegna il testo
                     If TypeOf formattedValue Is String Then
-                        graphics.DrawString(CStr(formattedValue), newFont, New SolidBrush(System.Drawing.SystemColors.GrayText), adjustedBounds, sf)
+                        graphics.DrawString(CStr(formattedValue), newFont, System.Drawing.SystemBrushes.GrayText, adjustedBounds, sf)
                     End If
                 End If
             Else
@@ -458,6 +461,8 @@ Partial Public Class Frm_Principale
                 adjustedBounds.Width = adjustedBounds.Width - 3
                 graphics.DrawString(CStr(formattedValue), newFont, System.Drawing.SystemBrushes.ControlText, adjustedBounds, sf)                   'Disegna il testo
             End If
+            sf.Dispose()
+            newFont.Dispose()
         End Sub
 
     End Class
@@ -545,7 +550,7 @@ Partial Public Class Frm_Principale
                 Try
                     ' The wheel message carries screen coordinates in lParam: the low word is X and
                     ' the high word is Y. For example, lParam &H00C80064 gives X = 100 and Y = 200.
-                    Dim hWnd As IntPtr = WindowFromPoint(New Point(m.LParam.ToInt32() And &HFFFF, m.LParam.ToInt32() >> 16))
+                    Dim hWnd As IntPtr = WindowFromPoint(New Point((m.LParam.ToInt32() << 16) >> 16, m.LParam.ToInt32() >> 16))
                     ' The message is forwarded only when the window under the pointer is a different
                     ' window and is a Windows Forms control. Returning True then stops the original
                     ' message, and returning False lets normal dispatch go ahead.
