@@ -165,6 +165,7 @@ Partial Public Class Frm_Principale
             Grid.Focus()
         Catch ex As Exception
             Debug.LOG("ERRORE BkwCaricaAnnui_DoWork -" & ex.Message)
+            If RD1.Checked Or RD2.Checked Then SfondoBloccato(Me, False, 0, "Caricamento in corso ...")
         End Try
     End Sub
 
@@ -241,9 +242,8 @@ Partial Public Class Frm_Principale
 
     Private Sub FiltroDate_Validating(sender As Object, e As CancelEventArgs) Handles DtpDa1.Validating, DtpA1.Validating, DtpDa2.Validating, DtpA2.Validating, DtpDa3.Validating, DtpA3.Validating
         ' Each picker pair keeps From no later than To. The other picker of the pair is moved to
-        ' match and takes the focus. This only applies while one picker of that pair has the
-        ' focus.
-        If DtpDa1.Focused Or DtpA1.Focused Then
+        ' match and takes the focus. Only the pair of the picker being validated is checked.
+        If sender Is DtpDa1 Or sender Is DtpA1 Then
             If sender Is DtpDa1 Then
                 If DtpA1.Value < DtpDa1.Value Then
                     DtpA1.Value = DtpDa1.Value
@@ -258,7 +258,7 @@ Partial Public Class Frm_Principale
             End If
         End If
 
-        If DtpDa2.Focused Or DtpA2.Focused Then
+        If sender Is DtpDa2 Or sender Is DtpA2 Then
             If sender Is DtpDa2 Then
                 If DtpA2.Value < DtpDa2.Value Then
                     DtpA2.Value = DtpDa2.Value
@@ -274,7 +274,7 @@ Partial Public Class Frm_Principale
         End If
 
         'DATE RICERCA FATTURE DOC ORIGINALE DA DOC NC
-        If DtpDa3.Focused Or DtpA3.Focused Then
+        If sender Is DtpDa3 Or sender Is DtpA3 Then
             If sender Is DtpDa3 Then
                 If DtpA3.Value < DtpDa3.Value Then
                     DtpA3.Value = DtpDa3.Value
