@@ -22,7 +22,7 @@ Partial Public Class Frm_Principale
                     Dim IdSelezionato% = -1
                     ' The selected id is read before FiltroGridSped rebuilds the rows, so the same
                     ' invoice can be selected again afterwards. -1 means nothing to restore.
-                    If GridFE1.Rows.Count > 0 Then IdSelezionato = GridFE1.SelectedRows(0).Cells("id").Value
+                    If GridFE1.SelectedRows.Count > 0 Then IdSelezionato = GridFE1.SelectedRows(0).Cells("id").Value
 
                     ' The validation runs before the panel is hidden, so on a missing choice the
                     ' panel stays open for correction.
@@ -79,7 +79,7 @@ Partial Public Class Frm_Principale
                     ToolTip.SetToolTip(CmdFiltri, CmdFiltri.Text)
 
                     ' Red marks active filters. A reset turns the button back to DarkGray.
-                    CmdCancellaFiltri.BackColor = Color.Red
+                    CmdCancellaFiltri.BackColor = If(NumFiltri = 0, Color.DarkGray, Color.Red)
 
                     SfondoBloccato(Me, False, 0, "Caricamento in corso ...")
 
@@ -87,7 +87,7 @@ Partial Public Class Frm_Principale
                     ' Bottone di conferma dell'applicazione dei filtri su Ricezione
 
                     Dim IdSelezionato% = -1
-                    If GridFE2.Rows.Count > 0 Then IdSelezionato = GridFE2.SelectedRows(0).Cells("id").Value
+                    If GridFE2.SelectedRows.Count > 0 Then IdSelezionato = GridFE2.SelectedRows(0).Cells("id").Value
 
                     ThisSender.Visible = False
                     VisualizzaPanel1 = False
@@ -124,7 +124,7 @@ Partial Public Class Frm_Principale
                     End If
                     ToolTip.SetToolTip(CmdFiltri, CmdFiltri.Text)
 
-                    CmdCancellaFiltri.BackColor = Color.Red
+                    CmdCancellaFiltri.BackColor = If(NumFiltri = 0, Color.DarkGray, Color.Red)
 
                     SfondoBloccato(Me, False, 0, "Caricamento in corso ...")
 
@@ -251,6 +251,7 @@ Partial Public Class Frm_Principale
         Catch ex As Exception
             ' Errors are only logged. sender.Name is resolved at run time under Option Strict Off.
             Debug.LOG("ERRORE ComandiPanel_Click (" & sender.Name & ") -" & ex.Message)
+            If sender Is CmdOK1 OrElse sender Is CmdOK2 Then SfondoBloccato(Me, False, 0, "Caricamento in corso ...")
         End Try
 
     End Sub
