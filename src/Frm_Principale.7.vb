@@ -140,6 +140,7 @@ Partial Public Class Frm_Principale
         Next k
 
         fillBrush.Dispose()
+        Pen.Dispose()
         path.Dispose()
     End Sub
 
