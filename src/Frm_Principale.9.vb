@@ -17,7 +17,7 @@ ChkInviaAMittente.Validated, TxtReceivePort.Validated, TxtReceiveHost.Validated,
                 Case sender Is TxtSMTPPort : If IniFile.IniRead("Protocollo di trasmissione", "Server port", "", False) = TxtSMTPPort.Text Then Exit Sub
                 Case sender Is TxtEmailMittente : If IniFile.IniRead("Protocollo di trasmissione", "Email del mittente", "", False) = TxtEmailMittente.Text Then Exit Sub
                 Case sender Is TxtPECAccount : If IniFile.IniRead("Parametri Email", "Username", "", False) = TxtPECAccount.Text Then Exit Sub
-                Case sender Is TxtPECPassword : If IniFile.IniRead("Parametri Email", "Password", "", False) = TxtPECPassword.Text Then Exit Sub
+                Case sender Is TxtPECPassword : If IniFile.IniRead("Parametri Email", "Password", "", False) = IIf(TxtPECPassword.Text = TxtPECPassword.Tag, "", EncryptPassword("!oli!oli!" & TxtPECPassword.Text)) Then Exit Sub
                 Case sender Is TxtNomeVisualizzato : If IniFile.IniRead("Parametri Email", "Nome visualizzato", "", False) = TxtNomeVisualizzato.Text Then Exit Sub
                 Case sender Is TxtEmailDestinatario : If IniFile.IniRead("Parametri Email", "Email destinatario", "", False) = TxtEmailDestinatario.Text Then Exit Sub
                 Case sender Is ChkInviaAMittente : If IniFile.IniRead("Parametri Email", "Spedire a mittente", "", False) = ChkInviaAMittente.Checked.ToString Then Exit Sub
@@ -57,7 +57,7 @@ ChkInviaAMittente.Validated, TxtReceivePort.Validated, TxtReceiveHost.Validated,
                 Case sender Is TxtSMTPPort : If LeggiParametro(31, True) = TxtSMTPPort.Text Then Exit Sub
                 Case sender Is TxtEmailMittente : If LeggiParametro(32, True) = TxtEmailMittente.Text Then Exit Sub
                 Case sender Is TxtPECAccount : If LeggiParametro(34, True) = TxtPECAccount.Text Then Exit Sub
-                Case sender Is TxtPECPassword : If LeggiParametro(35, True) = TxtPECPassword.Text Then Exit Sub
+                Case sender Is TxtPECPassword : If LeggiParametro(35, True) = IIf(TxtPECPassword.Text = TxtPECPassword.Tag, "", EncryptPassword("!oli!oli!" & TxtPECPassword.Text)) Then Exit Sub
                 Case sender Is TxtNomeVisualizzato : If LeggiParametro(20, True) = TxtNomeVisualizzato.Text Then Exit Sub
                 Case sender Is TxtEmailDestinatario : If LeggiParametro(27, True) = TxtEmailDestinatario.Text Then Exit Sub
                 Case sender Is ChkInviaAMittente : If LeggiParametro(21, True) = ChkInviaAMittente.Checked.ToString Then Exit Sub
