@@ -261,7 +261,7 @@ Module Modulo_Generale
 
                             'ArgoSecondario: una tra => GENERA || INVIA || VISUALIZZA
                             'ArgoTerziario: (variabile a seconda della scelta precedente)
-                            Dim Automatismi As New Classe_Automatismi(TipoAutomatismo, Val(args(1).Substring(3)), Split(args(2).Substring(3), ","))
+                            Dim Automatismi As New Classe_Automatismi(TipoAutomatismo, Val(args(1).Substring(3).TrimStart("_"c)), Split(args(2).Substring(3).TrimStart("_"c), ","))
 
                             If Automatismi.Connessione Then
                                 Esito = Automatismi.Automatismo
@@ -421,24 +421,25 @@ Module Modulo_Generale
     Friend Function LeggiSQLConnString_Oliged() As Boolean
         'Legge i parametri di connessione da Oliged.xml
         Try
-            Dim textreader As New XmlTextReader(Application.StartupPath & "\Oliged.xml") With {.WhitespaceHandling = WhitespaceHandling.None, .XmlResolver = Nothing}
-            textreader.Read()
+            Using textreader As New XmlTextReader(Application.StartupPath & "\Oliged.xml") With {.WhitespaceHandling = WhitespaceHandling.None, .XmlResolver = Nothing}
+                textreader.Read()
 
-            ' IsStartElement moves past any XML declaration to the root element, whose
-            ' dataBaseName attribute holds the database name.
-            If textreader.IsStartElement Then
-                ConnDB.Database = textreader.GetAttribute("dataBaseName") : Debug.LOG("Database = " & ConnDB.Database)
-            End If
+                ' IsStartElement moves past any XML declaration to the root element, whose
+                ' dataBaseName attribute holds the database name.
+                If textreader.IsStartElement Then
+                    ConnDB.Database = textreader.GetAttribute("dataBaseName") : Debug.LOG("Database = " & ConnDB.Database)
+                End If
 
-            ' Reading is positional. After the root, DBServerName, DBUsername and DBPassword must
-            ' come in this order as the next elements, or ReadElementString throws and the method
-            ' returns False.
-            textreader.Read()
-            ConnDB.DominioServer = textreader.ReadElementString("DBServerName") : Debug.LOG("Istanza = " & ConnDB.DominioServer)
-            ConnDB.UtenteServer = textreader.ReadElementString("DBUsername")
-            ConnDB.PasswordServer = textreader.ReadElementString("DBPassword")
+                ' Reading is positional. After the root, DBServerName, DBUsername and DBPassword
+                ' must come in this order as the next elements, or ReadElementString throws and
+                ' the method returns False.
+                textreader.Read()
+                ConnDB.DominioServer = textreader.ReadElementString("DBServerName") : Debug.LOG("Istanza = " & ConnDB.DominioServer)
+                ConnDB.UtenteServer = textreader.ReadElementString("DBUsername")
+                ConnDB.PasswordServer = textreader.ReadElementString("DBPassword")
 
-            textreader.Close()
+                textreader.Close()
+            End Using
             Return True
         Catch ex As Exception
             Debug.LOG("ERROR LeggiSQLConnString_Oliged -" & ex.Message) : Return False
@@ -677,7 +678,7 @@ Module Modulo_Generale
             If Identificativo = "" Then sqltmp &= IIf(sql.IndexOf("WHERE") > 0, " AND ", " WHERE ") & Ditta
             If Ditta = "" Then sqltmp &= IIf(sql.IndexOf("WHERE") > 0, " AND ", " WHERE ") & Identificativo
             If Ditta <> "" And Identificativo <> "" Then sqltmp &= IIf(sql.IndexOf("WHERE") > 0, " AND ", " WHERE ") & Ditta & " AND " & Identificativo
-            If AC <> "" Then sqltmp &= IIf(sql.IndexOf("WHERE") > 0, " AND ", " WHERE ") & AC
+            If AC <> "" Then sqltmp &= IIf(sqltmp.IndexOf("WHERE") > 0, " AND ", " WHERE ") & AC
         End If
 
         Dim Param As String
@@ -944,7 +945,7 @@ Module Modulo_Generale
             Return Cursors.Hand
         End Try
         '--- release ---
-        If (_Tmp <> IntPtr.Zero) Then DestroyIcon(_Tmp)
+        If (_Tmp <> IntPtr.Zero) Then Marshal.FreeHGlobal(_Tmp)
         _Tmp = New IntPtr
         '--- release ---
         If (_Info.hbmMask <> IntPtr.Zero) Then DeleteObject(_Info.hbmMask)
@@ -1086,8 +1087,10 @@ Module Modulo_Generale
     'Restituisce l'immagine del controllo selezionato (Screenshot)
     Friend Function GetControlImage(ByVal Control As Control) As Bitmap
         Dim image As New Bitmap(Control.Width, Control.Height, Imaging.PixelFormat.Format32bppArgb)
-        Dim gr As Graphics = Graphics.FromImage(image)
-        gr.CopyFromScreen(Control.PointToScreen(Control.Location).X, Control.PointToScreen(Control.Location).Y, 0, 0, Control.Size, CopyPixelOperation.SourceCopy)
+        Dim pos As Point = If(Control.Parent Is Nothing, Control.Location, Control.Parent.PointToScreen(Control.Location))
+        Using gr As Graphics = Graphics.FromImage(image)
+            gr.CopyFromScreen(pos.X, pos.Y, 0, 0, Control.Size, CopyPixelOperation.SourceCopy)
+        End Using
         Return image
     End Function
 

@@ -30,7 +30,8 @@ Public Class Fatture
     <Fact>
     Public Sub GeneraDaRigaDiComandoScriveLaFatturaESegnaLaRiga()
         Dim Progressivo As Long = Val(Ambiente.Valore("SELECT valore FROM FAT_ELPARAP WHERE id = 15"))
-        Ambiente.Esegui("GENERA", "AZI1", "DOC3")
+        ' The AZI_ and DOC_ forms name the same company and document as AZI1 and DOC3
+        Ambiente.Esegui("GENERA", "AZI_1", "DOC_3")
         Dim Nome As String = "IT01234567890_" & New Classe_FatturaXML().Base36Encode(Progressivo) & ".xml"
         Assert.Equal(Nome, Ambiente.Valore("SELECT nomefilexlm FROM FAT_EL WHERE ditta = 1 AND id = 3"))
         Assert.Equal("1", Ambiente.Valore("SELECT creatoXlm FROM FAT_EL WHERE ditta = 1 AND id = 3"))
