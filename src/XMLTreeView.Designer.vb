@@ -81,7 +81,7 @@ Partial Class XMLTreeView
         Me.TreeView_XML.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.TreeView_XML.Dock = System.Windows.Forms.DockStyle.None
         Me.TreeView_XML.DrawMode = System.Windows.Forms.TreeViewDrawMode.OwnerDrawText
-        Me.TreeView_XML.Location = New System.Drawing.Point(500 - (Me.LabelErrorCode.Width - 16), 35)
+        Me.TreeView_XML.Location = New System.Drawing.Point(Me.LabelErrorCode.Right, 35)
         Me.TreeView_XML.Name = "TreeView"
         Me.TreeView_XML.ShowLines = True
         Me.TreeView_XML.Size = New System.Drawing.Size(283, Me.Height - Me.LabelErrorCode.Top)
