@@ -315,18 +315,22 @@ Public Class XMLTreeView
             End If
             Dim txtSize As SizeF = e.Graphics.MeasureString(e.Node.Text.Trim(), oFont)
             Dim x As Integer = e.Bounds.Left - 2
-            e.Graphics.DrawRectangle(New Pen(Brushes.Green), e.Bounds.Right, e.Bounds.Top, txtSize.Width + 3, txtSize.Height)
-            e.Graphics.DrawString(e.Node.Text.Trim(), oFont, New SolidBrush(e.Node.ForeColor), x, e.Bounds.Top)
+            Using selPen As New Pen(Brushes.Green), txtBrush As New SolidBrush(e.Node.ForeColor)
+                e.Graphics.DrawRectangle(selPen, x, e.Bounds.Top, txtSize.Width + 3, txtSize.Height)
+                e.Graphics.DrawString(e.Node.Text.Trim(), oFont, txtBrush, x, e.Bounds.Top)
+            End Using
         Else
             e.DrawDefault = True
         End If
 
         ' If a node has a tag, draw its text after the node.
         If Not e.Node.Tag Is Nothing Then
-            Dim txtSize As SizeF = e.Graphics.MeasureString(CStr(e.Node.Tag), New Font(TreeView_XML.Font, FontStyle.Bold))
-            e.Graphics.FillRectangle(Brushes.White, e.Bounds.Right + 2, e.Bounds.Top, txtSize.Width + 3, txtSize.Height)
-            e.Graphics.DrawRectangle(New Pen(Brushes.Red), e.Bounds.Right + 2, e.Bounds.Top, txtSize.Width + 3, txtSize.Height)
-            e.Graphics.DrawString(CStr(e.Node.Tag), New Font(TreeView_XML.Font, FontStyle.Bold), Brushes.Red, e.Bounds.Right + 2, e.Bounds.Top)
+            Using tagFont As New Font(TreeView_XML.Font, FontStyle.Bold), tagPen As New Pen(Brushes.Red)
+                Dim txtSize As SizeF = e.Graphics.MeasureString(CStr(e.Node.Tag), tagFont)
+                e.Graphics.FillRectangle(Brushes.White, e.Bounds.Right + 2, e.Bounds.Top, txtSize.Width + 3, txtSize.Height)
+                e.Graphics.DrawRectangle(tagPen, e.Bounds.Right + 2, e.Bounds.Top, txtSize.Width + 3, txtSize.Height)
+                e.Graphics.DrawString(CStr(e.Node.Tag), tagFont, Brushes.Red, e.Bounds.Right + 2, e.Bounds.Top)
+            End Using
         End If
 
         If (e.State And TreeNodeStates.Focused) <> 0 Then
