@@ -107,7 +107,7 @@ Public Class XmlViewer
                 ' Attiva il caricamento delle diverse tabelle
                 Dim myData = New DataSet()
                 ' Tables are inferred from the XML structure, and any inline schema is ignored.
-                myData.ReadXml(Me._DataFilePath, XmlReadMode.IgnoreSchema)
+                myData.ReadXml(Me._DataFilePath, XmlReadMode.InferSchema)
                 ' A table index kept from a previous document can exceed this count. Item then
                 ' throws and the catch falls back to the XML view.
                 Me._DataTableCount = myData.Tables.Count
@@ -149,7 +149,7 @@ Public Class XmlViewer
                 ' Attiva il caricamento delle diverse tabelle
                 Dim myData As New DataSet
                 Dim rig As New StringReader(Me._DataString)
-                myData.ReadXml(rig, XmlReadMode.IgnoreSchema)
+                myData.ReadXml(rig, XmlReadMode.InferSchema)
                 Me._DataTableCount = myData.Tables.Count
 
                 ' Carica i dati 
@@ -166,16 +166,24 @@ Public Class XmlViewer
         Catch
             Me._GridViewModeReadError = True
             Me._DataTableCount = 0
+            Me.grdTableView.DataSource = Nothing
+            Me.webXmlView.DocumentText = Me._DataString
+            Me.SetViewMode(VIEW_MODE.XML)
         End Try
 
     End Sub
 
     Private Sub SetDataSetTableIndex(ByVal nTableIndex As Integer)
         ' An index is accepted only if it is below the count from the last table-mode load; with a
-        ' count of 0 every index is ignored. A valid index reloads from the file path.
+        ' count of 0 every index is ignored. A valid index reloads from the file path, or from
+        ' DataString when there is none.
         If Me._DataTableCount > nTableIndex Then
             Me._DataSetTableIndex = nTableIndex
-            Me.LoadDataFile()
+            If Me._DataFilePath = String.Empty Then
+                Me.LoadDataFromString()
+            Else
+                Me.LoadDataFile()
+            End If
         End If
     End Sub
 
@@ -186,7 +194,7 @@ Public Class XmlViewer
     Private Sub Control_BkwRun(sender As Object, e As DoWorkEventArgs) Handles bkwLoader.DoWork
         If Me.IsHandleCreated Then
             Try
-                Me.webXmlView.DocumentText = CStr(e.Argument)
+                Me.Invoke(New MethodInvoker(Sub() Me.webXmlView.DocumentText = CStr(e.Argument)))
             Catch
                 ' Nessuna gestione delle eccezioni
             End Try
