@@ -122,10 +122,10 @@ Partial Public Class Frm_Principale
                                 Dim PDFList() As String = Directory.GetFiles(Application.StartupPath & "\PDF\" & PercorsoPDF)
                                 Dim PdfSeach As String = ""
                                 For I As Integer = 0 To PDFList.Count - 1
-                                    ' The match is "<idt> -" anywhere in the full path and the
-                                    ' first hit wins; Directory.GetFiles does not guarantee any
-                                    ' order.
-                                    If PDFList(I).IndexOf(Row.Cells("idt").Value & " -") >= 0 Then
+                                    ' The match is "<idt> -" in the file name, not preceded by a
+                                    ' digit, and the first hit wins; Directory.GetFiles does not
+                                    ' guarantee any order.
+                                    If System.Text.RegularExpressions.Regex.IsMatch(IO.Path.GetFileName(PDFList(I)), "(^|\D)" & System.Text.RegularExpressions.Regex.Escape(CStr(Row.Cells("idt").Value)) & " -") Then
                                         PdfSeach = PDFList(I)
                                         Exit For
                                     End If
