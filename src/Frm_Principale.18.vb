@@ -165,15 +165,15 @@ Partial Public Class Frm_Principale
 
                         ' DataView filter expressions take dates between # signs. The
                         ' yyyy/MM/dd form keeps the literal independent of the current
-                        ' culture. In day mode the upper bound is the picked day plus one.
-                        filtrodaaggiungere &= " AND (datafe >= #" & DtpDa2.Value.ToString("yyyy/MM/dd") & "# AND datafe <= #" & IIf(RbtPeriodo5.Checked, DtpDa2.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA2.Value.ToString("yyyy/MM/dd")) & "#)"
+                        ' culture. In day mode both bounds are the picked day.
+                        filtrodaaggiungere &= " AND (datafe >= #" & DtpDa2.Value.ToString("yyyy/MM/dd") & "# AND datafe <= #" & IIf(RbtPeriodo5.Checked, DtpDa2.Value.ToString("yyyy/MM/dd"), DtpA2.Value.ToString("yyyy/MM/dd")) & "#)"
                     End If
 
                     Debug.LOG(F5)
                 Else
                     Debug.LOG("Filtra per " & IIf(RbtPeriodo5.Checked, "il giorno " & Periodo.Split(",")(0), "il periodo " & Periodo.Split(",")(0) & " - " & Periodo.Split(",")(1)))
                     Filtri.Add(IIf(RbtPeriodo5.Checked, "Giorno " & Periodo.Split(",")(0), "Periodo (" & Periodo.Split(",")(0) & "-" & Periodo.Split(",")(1) & ")"))
-                    filtrodaaggiungere = "(datafe >= #" & DtpDa2.Value.ToString("yyyy/MM/dd") & "# AND datafe <= #" & IIf(RbtPeriodo5.Checked, DtpDa2.Value.AddDays(1).ToString("yyyy/MM/dd"), DtpA2.Value.ToString("yyyy/MM/dd")) & "#)"
+                    filtrodaaggiungere = "(datafe >= #" & DtpDa2.Value.ToString("yyyy/MM/dd") & "# AND datafe <= #" & IIf(RbtPeriodo5.Checked, DtpDa2.Value.ToString("yyyy/MM/dd"), DtpA2.Value.ToString("yyyy/MM/dd")) & "#)"
                 End If
 
                 Filtro2 = filtrodaaggiungere
