@@ -334,6 +334,7 @@ Public Class Classe_Automatismi
             Dim lista As New Classe_Email
             Dim ClasseZip As New Classe_ZIP
             Dim FilePerAllegato As New List(Of String)
+            Dim ProgressiviRinominati As Integer = 0
 
             AddHandler lista.NewLOG, AddressOf LogSpedizioneEmail
 
@@ -362,7 +363,8 @@ Public Class Classe_Automatismi
                     If FatturaEL.Item("percheesitoerr").Trim <> "" Then
                         Dim doc As New Xml.XmlDocument
                         Dim FatturaXML As New Classe_FatturaXML
-                        Dim Progressivo As Long = Val(LeggiParametro(15))
+                        Dim Progressivo As Long = Val(LeggiParametro(15)) + ProgressiviRinominati
+                        ProgressiviRinominati += 1
                         Dim nuovonomefilexlm As String = FatturaEL.Item("nomefilexlm").Trim.Split("_")(0) & "_" & FatturaXML.Base36Encode(Progressivo) & ".xml"
                         FileXML = TmpArchivioInvio & subFolder & FatturaEL.Item("nomefilexlm").Trim
                         doc.Load(FileXML)
@@ -381,7 +383,7 @@ Public Class Classe_Automatismi
                         FilePerAllegato.Add(FileXML)
                     ElseIf ZipFile = True Then
                         If Not IO.File.Exists(FileXML.Replace(".xml", ".zip")) Then
-                            If ClasseZip.Zip(FileXML) Then FilePerAllegato.Add(FileXML)
+                            If ClasseZip.Zip(FileXML) Then FilePerAllegato.Add(FileXML) Else Documenti(i).Check = False
                         Else
                             FilePerAllegato.Add(FileXML)
                         End If
@@ -396,7 +398,7 @@ Public Class Classe_Automatismi
                 Dim FileForAttach As List(Of String)
                 UpdQuery = ""
                 NomeFileZip = ""
-                FileForAttach = FilePerAllegato
+                FileForAttach = New List(Of String)(FilePerAllegato)
                 If ZipFile = True And ZipUnico = False Then
                     Debug.LOG("Creazione di tanti file zip quanti sono i documenti XML selezionati")
                     If ClasseZip.Zip(FilePerAllegato, ZipFileMode.AllFilesSeparate) Then
@@ -408,8 +410,8 @@ Public Class Classe_Automatismi
                     Else
                         UpdQuery3 = "esitoZip = 'Errore', "
                         Debug.LOG("ERRORE InviaFileXML -Errore nella creazione di uno dei file Zip; uno o più file non sono stati trovati nel percorso specificato")
-                        UpdQuery = "UPDATE FAT_EL SET inviatoXlm = '0', esitoZip = 'Errore', nomedelfilezip = '', percheesitoerr = 'Errore nella creazione del file " & "REPLACE(NomefileXlm, '.xml', '.zip')" & "; uno o più file non sono stati trovati nel percorso specificato', modalitadiinvio = '', " & UpdQuery3 & "nomedelfilezip = '', log_invio = @File WHERE ditta = " & IDAzienda.ToString & " AND id IN (" & Join(Array.ConvertAll(Tmp_Doc, AddressOf IdDocumento), ",") & ")"
-                        If Not ConnDB.EseguiQuerySenzaRisultato(UpdQuery) Then Debug.LOG("ERRORE InviaFileXML -Errore nella query : " & UpdQuery)
+                        UpdQuery = "UPDATE FAT_EL SET inviatoXlm = '0', " & UpdQuery3 & "percheesitoerr = 'Errore nella creazione del file ' + REPLACE(NomefileXlm, '.xml', '.zip') + '; uno o più file non sono stati trovati nel percorso specificato', modalitadiinvio = '', nomedelfilezip = '', log_invio = @File WHERE ditta = " & IDAzienda.ToString & " AND id IN (" & Join(Array.ConvertAll(Tmp_Doc, AddressOf IdDocumento), ",") & ")"
+                        If Not ConnDB.EseguiQuerySenzaRisultato(UpdQuery, , New Classe_SQL.Parametro("@File", New Byte(-1) {})) Then Debug.LOG("ERRORE InviaFileXML -Errore nella query : " & UpdQuery)
                     End If
                 ElseIf ZipFile = True And ZipUnico = True Then
                     Debug.LOG("Creazione di un solo file zip con tutti i documenti XML selezionati")
@@ -422,8 +424,8 @@ Public Class Classe_Automatismi
                     Else
                         UpdQuery3 = "esitoZip = 'Errore', "
                         Debug.LOG("ERRORE InviaFileXML -Errore nella creazione del file " & FilePerAllegato(0).Replace(".xml", ".zip") & "; uno o più file non sono stati trovati nel percorso specificato")
-                        UpdQuery = "UPDATE FAT_EL SET inviatoXlm = '0', esitoZip = 'Errore', nomedelfilezip = '', percheesitoerr = 'Errore nella creazione del file " & FilePerAllegato(0).Replace(".xml", ".zip") & "; uno o più file non sono stati trovati nel percorso specificato', modalitadiinvio = '', " & UpdQuery3 & "nomedelfilezip = '', log_invio = @File WHERE ditta = " & IDAzienda.ToString & " AND id IN (" & Join(Array.ConvertAll(Tmp_Doc, AddressOf IdDocumento), ",") & ")"
-                        If Not ConnDB.EseguiQuerySenzaRisultato(UpdQuery) Then Debug.LOG("ERRORE InviaFileXML -Errore nella query : " & UpdQuery)
+                        UpdQuery = "UPDATE FAT_EL SET inviatoXlm = '0', " & UpdQuery3 & "percheesitoerr = 'Errore nella creazione del file " & FilePerAllegato(0).Replace(".xml", ".zip").Replace("'", "''") & "; uno o più file non sono stati trovati nel percorso specificato', modalitadiinvio = '', nomedelfilezip = '', log_invio = @File WHERE ditta = " & IDAzienda.ToString & " AND id IN (" & Join(Array.ConvertAll(Tmp_Doc, AddressOf IdDocumento), ",") & ")"
+                        If Not ConnDB.EseguiQuerySenzaRisultato(UpdQuery, , New Classe_SQL.Parametro("@File", New Byte(-1) {})) Then Debug.LOG("ERRORE InviaFileXML -Errore nella query : " & UpdQuery)
                     End If
                 Else
                     Debug.LOG("Caricamento dei documenti XML selezionati")
@@ -445,7 +447,7 @@ Public Class Classe_Automatismi
                     For i As Integer = 0 To Documenti.Length - 1
                         If Documenti(i).Check Then
                             Dim IdDoc As String = IdDocumento(Documenti(i).Doc)
-                            Dim Index As Integer = IIf(ZipUnico = True, 0, i)
+                            Dim Index As Integer = IIf(ZipUnico = True, 0, Documenti.Take(i).Count(Function(d) d.Check))
                             Dim FatturaEL As DataRowView = TabFatEl(TabFatEl.Find({IDAzienda, Val(Documenti(i).Doc)}))
                             If FatturaEL.Item("percheesitoerr").Trim <> "" Then
                                 If Not SalvaParametro(15, Convert.ToString(Val(LeggiParametro(15)) + 1)) Then Debug.LOG("ERRORE GeneraFileXML -Errore nel salvataggio del progressivo nella tabella " & IIf(Convert.ToBoolean(LeggiParametro(16)), "''FATEL_PARAP'', ID parametro 15", "''parap'' di Windistri"))
@@ -495,6 +497,7 @@ Public Class Classe_Automatismi
 
             Return True
         Catch ex As Exception
+            If IO.File.Exists(Application.StartupPath & "\LogSpedizione.txt") Then IO.File.Delete(Application.StartupPath & "\LogSpedizione.txt")
             Debug.LOG("ERRORE InviaFileXML - " & ex.Message)
             Return False
         End Try

@@ -211,7 +211,8 @@ Public Class Posta
         ' Impostazioni PEC già verificate con la prova email
         Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_ELPARAP SET valore = 'True' WHERE id = 14")
         Ambiente.Esegui("GENERA", "AZI1", "DOC4")
-        Ambiente.Esegui("INVIA", "AZI1", "DOC4")
+        ' Document 2, sent already, is skipped
+        Ambiente.Esegui("INVIA", "AZI1", "DOC2,4")
         Assert.Equal("1", Campo("inviatoXlm", 4))
         Assert.NotEqual("", Campo("dataeorainvioxlm", 4))
         Assert.Equal("1", Ambiente.Valore("SELECT COUNT(*) FROM FAT_ELLOG WHERE ditta = 1 AND id = 4 AND tipo_oper = 'INVIA_OK'"))
@@ -221,10 +222,13 @@ Public Class Posta
     <Fact>
     Public Sub ReinvioDaRigaDiComandoDopoUnInvioFallito()
         Documento4NonInviato()
+        ' A second failed document in the same batch takes the next number
+        Ambiente.Esegui("GENERA", "AZI1", "DOC3")
+        Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_EL SET inviatoXlm = '0', percheesitoerr = 'Timeout' WHERE ditta = 1 AND id = 3")
         Dim Primo As String = Campo("nomefilexlm", 4)
-        Ambiente.Esegui("INVIA", "AZI1", "DOC4")
+        Ambiente.Esegui("INVIA", "AZI1", "DOC3,4")
         Assert.NotEqual(Primo, Campo("nomefilexlm", 4))
-        Assert.Equal({Campo("nomefilexlm", 4)}, Messaggi("sdi01@pec.fatturapa.it").Single.Attachments.Select(Function(A) A.ContentType.Name))
+        Assert.Equal({Campo("nomefilexlm", 3), Campo("nomefilexlm", 4)}, Messaggi("sdi01@pec.fatturapa.it").Single.Attachments.Select(Function(A) A.ContentType.Name))
     End Sub
 
     <Fact>
