@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Xunit
 
-''' <summary>The host database through the SQL Server stand-in (issue: SQL Server stand-in, schema, sample data).</summary>
+''' <summary>The host database through the SQL Server stand-in.</summary>
 Public Class Database
     Implements IClassFixture(Of Ambiente)
 

@@ -10,7 +10,7 @@ Imports Org.BouncyCastle.Security
 Imports Org.BouncyCastle.X509
 Imports Xunit
 
-''' <summary>Invoice jobs (issue 7): generate, import, previews, grid print, VISUALIZZA, status menu, Explorer.</summary>
+''' <summary>Invoice jobs: generate, import, previews, grid print, VISUALIZZA, status menu, Explorer.</summary>
 Public Class Fatture
     Implements IClassFixture(Of Ambiente)
 

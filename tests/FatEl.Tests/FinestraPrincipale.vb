@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Xunit
 
-''' <summary>Start of the main window (issue: build, start).</summary>
+''' <summary>Start of the main window.</summary>
 Public Class FinestraPrincipale
     Implements IClassFixture(Of Ambiente)
 

@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Imports System.IO
 Imports Xunit
 
-''' <summary>The main window's sections, grid and forward panel (issue: events no code handled).</summary>
+''' <summary>The main window's sections, grid and forward panel.</summary>
 Public Class Navigazione
     Implements IClassFixture(Of Ambiente)
 

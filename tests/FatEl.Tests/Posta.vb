@@ -4,7 +4,7 @@ Imports MimeKit
 Imports Xunit
 
 ''' <summary>
-''' Mail jobs (issue 6) against the PEC provider and SdI stand-ins: test mail, sending invoices,
+''' Mail jobs against the PEC provider and SdI stand-ins: test mail, sending invoices,
 ''' reading outcomes and supplier invoices, forwarding documents. Each test gets a fresh database,
 ''' empty mailboxes and empty archive folders.
 ''' </summary>
