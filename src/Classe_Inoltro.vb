@@ -188,7 +188,7 @@ Public Class Classe_Inoltro
                     Dim DocPdf As String = ""
                     For i As Integer = 0 To Documenti.Length - 1
                         ' Takes the first file whose name contains the id, not preceded by a digit, followed by " -".
-                        If System.Text.RegularExpressions.Regex.IsMatch(IO.Path.GetFileName(Documenti(i)), "(^|\D)" & System.Text.RegularExpressions.Regex.Escape(CStr(DB("IDDocumentoOligest"))) & " -") Then
+                        If FileDelDocumento(Documenti(i), DB("IDDocumentoOligest")) Then
                             DocPdf = Documenti(i)
                             Exit For
                         End If

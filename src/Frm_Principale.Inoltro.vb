@@ -125,7 +125,7 @@ Partial Public Class Frm_Principale
                                     ' The match is "<idt> -" in the file name, not preceded by a
                                     ' digit, and the first hit wins; Directory.GetFiles does not
                                     ' guarantee any order.
-                                    If System.Text.RegularExpressions.Regex.IsMatch(IO.Path.GetFileName(PDFList(I)), "(^|\D)" & System.Text.RegularExpressions.Regex.Escape(CStr(Row.Cells("idt").Value)) & " -") Then
+                                    If FileDelDocumento(PDFList(I), Row.Cells("idt").Value) Then
                                         PdfSeach = PDFList(I)
                                         Exit For
                                     End If

@@ -300,6 +300,14 @@ Module Modulo_Generale
         Return IIf(Percorso.Trim() = "", Path, Percorso.Trim() & IIf(Right(Percorso, 1) = "\", "", "\"))
     End Function
 
+    ''' <summary>
+    ''' Whether the name of File holds the document id followed by " -", not right after another
+    ''' digit: for id 12, "12 - Fattura.pdf" matches and "112 - Fattura.pdf" does not.
+    ''' </summary>
+    Friend Function FileDelDocumento(ByVal File As String, ByVal Id As Object) As Boolean
+        Return System.Text.RegularExpressions.Regex.IsMatch(Path.GetFileName(File), "(^|\D)" & System.Text.RegularExpressions.Regex.Escape(CStr(Id)) & " -")
+    End Function
+
 #Region "Controllo dei programmi"
 
     'Ricerca Windistri / Oligest per definirne il percorso iniziale e per avere la connectString necessaria alla connessione sql
