@@ -489,17 +489,16 @@ Public Class Classe_Automatismi
                 Debug.LOG("I file xml con ID " & Join(Tmp_Doc, ", ") & " non sono stati elaborati perché già gestiti in precedenza")
             End If
 
-            If IO.File.Exists(Application.StartupPath & "\LogSpedizione.txt") Then IO.File.Delete(Application.StartupPath & "\LogSpedizione.txt")
-
             RemoveHandler lista.NewLOG, AddressOf LogSpedizioneEmail
             ClasseZip = Nothing
             lista = Nothing
 
             Return True
         Catch ex As Exception
-            If IO.File.Exists(Application.StartupPath & "\LogSpedizione.txt") Then IO.File.Delete(Application.StartupPath & "\LogSpedizione.txt")
             Debug.LOG("ERRORE InviaFileXML - " & ex.Message)
             Return False
+        Finally
+            If IO.File.Exists(Application.StartupPath & "\LogSpedizione.txt") Then IO.File.Delete(Application.StartupPath & "\LogSpedizione.txt")
         End Try
     End Function
 

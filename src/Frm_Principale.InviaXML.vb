@@ -444,11 +444,6 @@ Partial Public Class Frm_Principale
 
             End If
 
-            ' Cancello subito il file LOG
-            If System.IO.File.Exists(Application.StartupPath & "\LogSpedizione.txt") Then
-                System.IO.File.Delete(Application.StartupPath & "\LogSpedizione.txt")
-            End If
-
             ' Classe_Email1 is local, and detaching here keeps the form method from being
             ' referenced after the send.
             RemoveHandler Classe_Email1.NewLOG, AddressOf LogSpedizioneEmail
@@ -468,14 +463,16 @@ Partial Public Class Frm_Principale
         Catch ex As Exception
 
             ' Any exception from the file, grid or database steps ends here. The cleanup after the
-            ' loop is skipped on this path, so LogSpedizione.txt is deleted here before the next
-            ' send.
-            If System.IO.File.Exists(Application.StartupPath & "\LogSpedizione.txt") Then
-                System.IO.File.Delete(Application.StartupPath & "\LogSpedizione.txt")
-            End If
+            ' loop is skipped on this path, but Finally still deletes LogSpedizione.txt.
             Debug.LOG("ERRORE InviaFileXML -" & ex.Message)
             SfondoBloccato(Me, False, 0, "Caricamento in corso ...") ' Sfondo
             Return False
+
+        Finally
+            ' Cancello subito il file LOG
+            If System.IO.File.Exists(Application.StartupPath & "\LogSpedizione.txt") Then
+                System.IO.File.Delete(Application.StartupPath & "\LogSpedizione.txt")
+            End If
 
         End Try
 
