@@ -77,7 +77,7 @@ Public Class Classe_Email
                     End If
                     NewMessage.Subject = Subject
                     Dim bodyBuilder As New BodyBuilder()
-                    bodyBuilder.HtmlBody = Body
+                    If EnumFormat = TextFormat.Plain Then bodyBuilder.TextBody = Body Else bodyBuilder.HtmlBody = Body
                     ' Aggiungiamo gli allegati al messaggio
                     If MailAttachments IsNot Nothing Then
                         If MailAttachments.Count > 0 Then
@@ -125,9 +125,9 @@ Public Class Classe_Email
         Try
             Dim LOGFile As String = Application.StartupPath & "\LOG\" & Now.Date.ToShortDateString.Replace("/", "-") & "_pop3.log"
             Dim DataMin As Date, DataMax As Date
-            ' Filter is read without a null check, so callers pass a list. Zero items means no
-            ' date range, one item means a single day, and two items mean from the first date to
-            ' the second.
+            ' No Filter, or zero items, means no date range, one item means a single day, and two
+            ' items mean from the first date to the second.
+            If Filter Is Nothing Then Filter = New List(Of Object)
             If Filter.Count > 0 Then
                 DataMin = Filter(0)
                 DataMax = If(Filter.Count = 1, Filter(0), Filter(1))
@@ -213,10 +213,13 @@ Public Class Classe_Email
                             RaiseEvent NewLOG(Me, New LogEventArgs("Ricerca delle nuove email in corso ..."))
                             ListUID.AddRange(Uids)
                             ' Se le UID sono già presenti c'è bisogno di rimuoverle
-                            If SeenUIDs.Count > 0 Then
+                            If SeenUIDs IsNot Nothing AndAlso SeenUIDs.Count > 0 Then
                                 LastSeenUID = SeenUIDs(SeenUIDs.Count - 1)
                                 ' Rimuoviamo i messaggi già letti
                                 Dim IndexEmail As Integer = ListUID.IndexOf(LastSeenUID)
+                                ' A marker deleted from the server gives way to the last seen UID
+                                ' still there.
+                                If IndexEmail < 0 Then IndexEmail = ListUID.FindLastIndex(AddressOf SeenUIDs.Contains)
                                 ' Removes everything up to and including the marker. With Uids =
                                 ' a,b,c,d and marker b, IndexOf is 1, two items are removed, and
                                 ' c,d remain.
@@ -336,6 +339,7 @@ Public Class Classe_Email
                             ' run is fetched.
                             If LastUID(0).Trim = "" Then LastUID(0) = ImapClient.Inbox.UidNext.ToString
                             ' Effettuiamo la ricerca delle email in base alle preferenze impostate dall'utente
+                            If Filter Is Nothing Then Filter = New List(Of Object)
                             Dim StartUniqueID As New UniqueId(IIf(Filter.Count = 0, Val(LastUID(0)), 1))
                             ' One below UInt32.MaxValue, so the range reaches every realistic UID.
                             Dim EndUniqueID As New UniqueId(4294967294)
@@ -343,9 +347,9 @@ Public Class Classe_Email
                             Dim UniqueIdRange As New UniqueIdRange(StartUniqueID, EndUniqueID)
                             Dim FormatoData As CultureInfo = CultureInfo.InvariantCulture
                             If Filter.Count > 0 Then RaiseEvent NewLOG(Me, New LogEventArgs("Controllo delle email precedenti filtrando " & If(Filter.Count = 1, "la data del " & Filter(0).ToShortDateString, "il periodo " & Filter(0).ToShortDateString & " - " & Filter(1).ToShortDateString)))
-                            If Filter.Count = 1 Then QueryBox = SearchQuery.All.And(SearchQuery.SentOn(CDate(Filter(0)).ToString("dd-MMM-yyyy", FormatoData)))
+                            If Filter.Count = 1 Then QueryBox = SearchQuery.All.And(SearchQuery.SentOn(CDate(Filter(0))))
                             If Filter.Count = 2 Then
-                                Dim DataMin As Date = CDate(Filter(0)).ToString("dd-MMM-yyyy", FormatoData), DataMax As Date = CDate(Filter(1)).ToString("dd-MMM-yyyy", FormatoData)
+                                Dim DataMin As Date = CDate(Filter(0)), DataMax As Date = CDate(Filter(1))
                                 ' IMAP SENTBEFORE excludes its date, so the day after DataMax ends the period.
                                 QueryBox = SearchQuery.All.And(SearchQuery.SentSince(DataMin)).And(SearchQuery.SentBefore(DataMax.AddDays(1)))
                             End If
@@ -403,8 +407,8 @@ Public Class Classe_Email
             EmailReceiving.DataOra = Message.Date.DateTime
             ' Prefers the Reply-To address over From, matching the sender check above.
             EmailReceiving.EmailFrom = If(Message.ReplyTo.Mailboxes.Count > 0, Message.ReplyTo.Mailboxes(0).Address, Message.From.Mailboxes(0).Address)
-            EmailReceiving.FormatEmail = IIf(Message.HtmlBody.Trim = "", MailFormat.Normale, MailFormat.HTML)
-            EmailReceiving.Body = IIf(Message.HtmlBody.Trim = "", Message.TextBody, Message.HtmlBody)
+            EmailReceiving.FormatEmail = IIf(If(Message.HtmlBody, "").Trim = "", MailFormat.Normale, MailFormat.HTML)
+            EmailReceiving.Body = IIf(If(Message.HtmlBody, "").Trim = "", Message.TextBody, Message.HtmlBody)
             EmailReceiving.Subject = Message.Subject
             EmailReceiving.Attachments = New List(Of Attachment)
             Using MemoryMail As New System.IO.MemoryStream

@@ -406,6 +406,32 @@ Public Class Posta
     End Sub
 
     <Fact>
+    Public Sub LaPostaInTestoSempliceSiRiceveSenzaFiltriEConLUltimoUidSparito()
+        Dim Email As New Classe_Email, Uids As List(Of String) = Nothing
+        Dim Invia = Sub(Oggetto As String, Numero As Integer)
+                        Assert.Equal("True", Email.SendEmail(TipoMail.PEC, "127.0.0.1", 2525, "alfa@pec.alfa.test", "alfa2026", False, MailFormat.Normale, "alfa@pec.alfa.test", New List(Of String)({"studio@pec.studio.test"}), Oggetto, "Testo semplice", Nothing))
+                        Dim Limite As Date = Now.AddSeconds(20)
+                        Do While Messaggi("studio@pec.studio.test").Count < Numero AndAlso Now < Limite
+                            Ambiente.Attendi(100)
+                        Loop
+                    End Sub
+        Invia("Primo", 1)
+        ' POP3 without date filters and without UIDs read before
+        Assert.True(Email.ReceiveEmail(TipoRicezione.POP3, "127.0.0.1", 1110, "studio@pec.studio.test", "studio2026", False, Uids))
+        Assert.Equal(MailFormat.Normale, Email.MailingList.Single.FormatEmail)
+        Assert.Equal("Testo semplice", Email.MailingList.Single.Body.Trim)
+        ' The last UID seen is no longer on the server: only the new mail is read
+        Uids.Add("sparito")
+        Invia("Secondo", 2)
+        Email.ReceiveEmail(TipoRicezione.POP3, "127.0.0.1", 1110, "studio@pec.studio.test", "studio2026", False, Uids)
+        Assert.Equal({"Primo", "Secondo"}, Email.MailingList.Select(Function(M) M.Subject))
+        ' IMAP from the first UID without date filters, then with today's dates
+        Email.ReceiveEmail(TipoRicezione.IMAP, "127.0.0.1", 1143, "studio@pec.studio.test", "studio2026", False, New List(Of String)({"1"}))
+        Email.ReceiveEmail(TipoRicezione.IMAP, "127.0.0.1", 1143, "studio@pec.studio.test", "studio2026", False, New List(Of String)({"1"}), "", "", New List(Of Object)({Today, Today}))
+        Assert.Equal(6, Email.MailingList.Count)
+    End Sub
+
+    <Fact>
     Public Sub PasswordErrataSegnalata()
         Using F As Frm_Principale = Apri()
             F.TxtPECPassword.Text = "sbagliata"
