@@ -260,7 +260,7 @@ Public Class Classe_Automatismi
                     UpdQuery5 = "percheesitoerr = '', " ' Se il file è creato correttamente, azzero il rifiuto che a causa dell'errore è bloccante
                     UpdQuery = ""
                     If esito = "File XML creato da inviare" Then
-                        If Val(FatturaEL.Item("creatoXlm").Trim) = 0 And FatturaEL.Item("nomefilexlm").Trim = "" Then
+                        If Not (Val(FatturaEL.Item("creatoXlm")) > 0 And Val(FatturaEL.Item("inviatoXlm").Trim) = 0 AndAlso FatturaEL.Item("nomefilexlm").Trim <> "") Then
                             If Convert.ToBoolean(LeggiParametro(16)) Then
                                 SalvaParametro(15, (Convert.ToInt64(LeggiParametro(15)) + 1).ToString)
                             ElseIf Not SalvaProgressivoWindistri(Progressivo) Then

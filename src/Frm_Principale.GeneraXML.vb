@@ -101,9 +101,9 @@ Partial Public Class Frm_Principale
                     ' Success is detected only by this exact text. Any other message is treated as
                     ' a validation error.
                     If Msg = "File XML creato da inviare" Then
-                        ' Only tag 1 takes a new number. Tag 3 reuses the decoded number and tag 5
-                        ' keeps the loaded one, so neither of them advances the counter.
-                        If Riga.Cells("BtnEsito").Tag = 1 Then
+                        ' Only a tag 3 with a stored name reuses its decoded number. Every other
+                        ' document took the loaded one, so the counter advances.
+                        If Not (Riga.Cells("BtnEsito").Tag = 3 AndAlso R("nomefilexlm").Trim <> "") Then
                             If Convert.ToBoolean(LeggiParametro(16, False)) Then
                                 ' This branch stores the saved value plus one, while the other
                                 ' branch stores AppoProgressivo itself.

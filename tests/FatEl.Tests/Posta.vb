@@ -339,6 +339,24 @@ Public Class Posta
     End Sub
 
     <Fact>
+    Public Sub UnaFatturaScartataRigenerataNonCedeIlSuoNumero()
+        Fattura1Incompleta()
+        Using F As Frm_Principale = Apri()
+            Fattura1Scartata(F)
+            Fatture.Rispondi(Sub(M) CType(M, Frm_MsgBox).CmdSI.PerformClick())
+            CliccaCella(F.GridFE1, 1, 1)
+            CliccaCella(F.GridFE1, 1, 3)
+            Assert.NotEqual(Campo("nomefilexlm", 1), Campo("nomefilexlm", 3))
+            F.Close()
+        End Using
+        ' The same from the command line, after the SdI rejected invoice 3
+        Modulo_Generale.ConnDB.EseguiQuerySenzaRisultato("UPDATE FAT_EL SET inviatoXlm = '1', percheesitoerr = 'Scarto', nomefilediritorno = 'IT01234567890_00002_NS_001.xml' WHERE ditta = 1 AND id = 3")
+        Ambiente.Esegui("GENERA", "AZI1", "DOC3")
+        Ambiente.Esegui("GENERA", "AZI1", "DOC4")
+        Assert.NotEqual(Campo("nomefilexlm", 3), Campo("nomefilexlm", 4))
+    End Sub
+
+    <Fact>
     Public Sub UnReinvioFallitoDallaGrigliaNonCedeIlSuoNumero()
         Fattura1Incompleta()
         Using F As Frm_Principale = Apri()
