@@ -85,7 +85,7 @@ Partial Public Class Frm_Principale
                     Dim Row As DataGridViewRow = FindRow(GridFE.Rows.Cast(Of DataGridViewRow).ToList, GridFE.Columns("id").Index, IDS)
                     ' Default log text for when no XML is attached; the ChkInviaXML line further
                     ' down replaces it.
-                    Dim DwLogDR As String = ", 'INOLTRO_OK', " & "'Documento " & Replace(Row.Cells("nomefilexlm").Value & "", "'", "''") & " inoltrato senza allegati'"
+                    Dim DwLogDR As String = ", 'INOLTRO_OK', " & "'Documento " & Replace(Row?.Cells("nomefilexlm").Value & "", "'", "''") & " inoltrato senza allegati'"
                     Dim Caricato As Boolean = False ' Controllo flag
                     Dim PdfOK As Boolean = False
                     ' Rows that are not found, lack an XML name, or whose first cell Tag is not 1

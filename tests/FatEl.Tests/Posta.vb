@@ -380,6 +380,12 @@ Public Class Posta
             F.RD1.Checked = True
             Ambiente.Attendi(500)
             CliccaCella(F.GridFE1, 0, 1)
+            ' Invoice 3, ticked too, is hidden by the customer filter and left out
+            CliccaCella(F.GridFE1, 0, 3)
+            F.CmdFiltri.PerformClick()
+            F.LsvClienti.FindItemWithText("Gamma Costruzioni Srl").Checked = True
+            F.CmdOK1.PerformClick()
+            Ambiente.Attendi(500)
             F.CmdInviaDocumenti1.PerformClick()
             F.TxtDestinatarioInvio.Text = "studio@pec.studio.test"
             F.TxtOggettoInvio.Text = "Fatture di novembre"
