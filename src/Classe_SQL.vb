@@ -357,6 +357,7 @@ Friend Class Classe_SQL
 
     <ComponentModel.Description("Serve per Eseguire una Query senza nessun risultato di Ritorno, Per Esempio una Query di DELETE o UPDATE")>
     Function EseguiQueryIdentityInsert(SQL As String, Optional Transazione As SqlTransaction = Nothing, Optional CN_DB As SqlConnection = Nothing) As Long
+        Dim TR_Locale As SqlTransaction = Nothing
         Try
             ' -1 is the failure result on every path.
             EseguiQueryIdentityInsert = -1
@@ -390,7 +391,6 @@ Friend Class Classe_SQL
             ' yields NULL when no identity row was inserted.
             SQL += "; SELECT SCOPE_IDENTITY() AS ID"
 
-            Dim TR_Locale As SqlTransaction = Nothing
             Dim CMD As SqlCommand
             If TR_Esterno = True Then
                 CMD = New SqlCommand(SQL, CN_DB, Transazione)
@@ -399,7 +399,7 @@ Friend Class Classe_SQL
                 CMD = New SqlCommand(SQL, CN_Lavoro, TR_Locale)
             End If
 
-            Dim ID As String = CMD.ExecuteScalar
+            Dim ID As Object = CMD.ExecuteScalar
             If IsNothing(ID) Then
                 EseguiQueryIdentityInsert = -1
             ElseIf IsDBNull(ID) Then
@@ -412,8 +412,10 @@ Friend Class Classe_SQL
             If TR_Esterno = False Then TR_Locale.Commit()
             If IsDBNull(EseguiQueryIdentityInsert) Then EseguiQueryIdentityInsert = -1
             CMD.Dispose()
+            If TR_Esterno = False AndAlso CN_Lavoro IsNot CNInterno Then CN_Lavoro.Close()
         Catch ex As Exception
             ERRORE = ex.Message
+            If TR_Locale IsNot Nothing Then TR_Locale.Rollback()
             Return -1
         End Try
 
