@@ -122,7 +122,7 @@ Partial Public Class Frm_Principale
                                 If CODICEFISCALE = "" AndAlso Xml.SelectSingleNode("//FatturaElettronicaHeader/CessionarioCommittente/DatiAnagrafici/CodiceFiscale") IsNot Nothing Then CODICEFISCALE = Xml.SelectSingleNode("//FatturaElettronicaHeader/CessionarioCommittente/DatiAnagrafici/CodiceFiscale").InnerText.Trim
 
                                 If Manuale Then
-                                    If Not ((DatiAzienda("IdPaese").Trim = PARTITAIVA And DatiAzienda("IdCodice_tras").Trim = CODICEFISCALE) OrElse DatiAzienda("idcodfisc_tras").Trim = CODICEFISCALE OrElse (Xml.SelectSingleNode("//FatturaElettronicaHeader/CessionarioCommittente/DatiAnagrafici/IdFiscaleIVA/IdPaese").InnerText.Trim() = PARTITAIVA And Xml.SelectSingleNode("//FatturaElettronicaHeader/CessionarioCommittente/DatiAnagrafici/IdFiscaleIVA/IdCodice").InnerText.Trim() = CODICEFISCALE OrElse Xml.SelectSingleNode("//FatturaElettronicaHeader/CessionarioCommittente/DatiAnagrafici/CodiceFiscale").InnerText.Trim() = CODICEFISCALE)) Then
+                                    If Not ((DatiAzienda("IdPaese").Trim = PARTITAIVA And DatiAzienda("IdCodice_tras").Trim = CODICEFISCALE) OrElse DatiAzienda("idcodfisc_tras").Trim = CODICEFISCALE OrElse (Xml.SelectSingleNode("//FatturaElettronicaHeader/CessionarioCommittente/DatiAnagrafici/IdFiscaleIVA/IdPaese")?.InnerText.Trim() = PARTITAIVA And Xml.SelectSingleNode("//FatturaElettronicaHeader/CessionarioCommittente/DatiAnagrafici/IdFiscaleIVA/IdCodice")?.InnerText.Trim() = CODICEFISCALE OrElse Xml.SelectSingleNode("//FatturaElettronicaHeader/CessionarioCommittente/DatiAnagrafici/CodiceFiscale")?.InnerText.Trim() = CODICEFISCALE)) Then
                                         tmpFattErr = "Errore nei dati indicati nella fattura; " & If(CODICEFISCALE.Length = 16, "il codice fiscale è errato", "la partita IVA è errata")
                                         NewLOG(Me.LsvLOGS, New LogEventArgs("Il file """ & NomeFileMetadato & """ è stato salvato ed evidenziato perché vi sono informazioni (Partita IVA o Codice Fiscale) non corrette"))
                                         Debug.LOG("Il file """ & NomeFileMetadato & """ non contiene fatture per la ditta " & DatiAzienda("Denominazione_tras").Trim & "; verificare il contenuto del file XML ricevuto perché vi sono informazioni (Partita IVA o Codice Fiscale) non corrette!")
@@ -156,15 +156,15 @@ Partial Public Class Frm_Principale
                                     End If
 
                                     If Xml.SelectSingleNode("//FatturaElettronicaHeader/CedentePrestatore/Sede/Indirizzo") IsNot Nothing Then Indirizzo = Xml.SelectSingleNode("//FatturaElettronicaHeader/CedentePrestatore/Sede/Indirizzo").InnerText.Trim.Replace("'", "''")
-                                    If Xml.SelectSingleNode("//FatturaElettronicaBody/DatiGenerali/DatiGeneraliDocumento/Data") IsNot Nothing Then Data = Convert.ToDateTime(Xml.SelectSingleNode("//FatturaElettronicaBody/DatiGenerali/DatiGeneraliDocumento/Data").InnerText.Trim()).ToShortDateString
-                                    If Xml.SelectSingleNode("//FatturaElettronicaBody/DatiGenerali/DatiGeneraliDocumento/TipoDocumento") IsNot Nothing Then DocumentoTipo = Xml.SelectSingleNode("//FatturaElettronicaBody/DatiGenerali/DatiGeneraliDocumento/TipoDocumento").InnerText.Trim
-                                    If Xml.SelectSingleNode("//FatturaElettronicaBody/DatiGenerali/DatiGeneraliDocumento/Numero") IsNot Nothing Then DocumentoNumero = Xml.SelectSingleNode("//FatturaElettronicaBody/DatiGenerali/DatiGeneraliDocumento/Numero").InnerText.Trim
+                                    If FatturaNode.SelectSingleNode("DatiGenerali/DatiGeneraliDocumento/Data") IsNot Nothing Then Data = Convert.ToDateTime(FatturaNode.SelectSingleNode("DatiGenerali/DatiGeneraliDocumento/Data").InnerText.Trim()).ToShortDateString
+                                    If FatturaNode.SelectSingleNode("DatiGenerali/DatiGeneraliDocumento/TipoDocumento") IsNot Nothing Then DocumentoTipo = FatturaNode.SelectSingleNode("DatiGenerali/DatiGeneraliDocumento/TipoDocumento").InnerText.Trim
+                                    If FatturaNode.SelectSingleNode("DatiGenerali/DatiGeneraliDocumento/Numero") IsNot Nothing Then DocumentoNumero = FatturaNode.SelectSingleNode("DatiGenerali/DatiGeneraliDocumento/Numero").InnerText.Trim
                                     If Xml.SelectSingleNode("//FatturaElettronicaHeader/CedentePrestatore/DatiAnagrafici/IdFiscaleIVA/IdCodice") IsNot Nothing Then IdCodice = Xml.SelectSingleNode("//FatturaElettronicaHeader/CedentePrestatore/DatiAnagrafici/IdFiscaleIVA/IdCodice").InnerText.Trim
                                     If Xml.SelectSingleNode("//FatturaElettronicaHeader/CedentePrestatore/DatiAnagrafici/CodiceFiscale") IsNot Nothing Then CodiceFiscaleCedente = Xml.SelectSingleNode("//FatturaElettronicaHeader/CedentePrestatore/DatiAnagrafici/CodiceFiscale").InnerText.Trim
 
-                                    If Xml.SelectSingleNode("//FatturaElettronicaBody/Allegati") IsNot Nothing Then
+                                    If FatturaNode.SelectSingleNode("Allegati") IsNot Nothing Then
                                         Allegato = "Documento.pdf"
-                                        If Xml.SelectSingleNode("//FatturaElettronicaBody/Allegati/NomeAttachment") IsNot Nothing Then Allegato = Xml.SelectSingleNode("//FatturaElettronicaBody/Allegati/NomeAttachment").InnerText.Trim
+                                        If FatturaNode.SelectSingleNode("Allegati/NomeAttachment") IsNot Nothing Then Allegato = FatturaNode.SelectSingleNode("Allegati/NomeAttachment").InnerText.Trim
                                     End If
                                     Anno = Convert.ToDateTime(Data).Year
 

@@ -65,9 +65,14 @@ Partial Public Class Frm_Principale
                                                        .FileInfo = fileList}
 
                     ' A failed move, such as when the name already exists in the receiving folder,
-                    ' jumps to the Catch. Files moved before it stay moved but are never loaded.
+                    ' leaves that file where it is and out of the load; the others go on.
                     ' The path must end with a separator because the name is appended directly.
-                    File.Move(str, strPathRicezione & Path.GetFileName(str))
+                    Try
+                        File.Move(str, strPathRicezione & Path.GetFileName(str))
+                    Catch ex As Exception
+                        Debug.LOG("ERRORE ImportFilesXML -" & ex.Message)
+                        Continue For
+                    End Try
 
                     allegatiList.Add(att)
 

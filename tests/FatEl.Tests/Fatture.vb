@@ -142,6 +142,35 @@ Public Class Fatture
     End Sub
 
     <Fact>
+    Public Sub ImportaDueFattureInUnFileESaltaQuelloGiaRicevuto()
+        ' A file of two invoices to a buyer known by tax code alone, and one whose name the receiving folder holds already.
+        Dim Fattura As XDocument = XDocument.Load(Path.Combine(Invio, "IT09876543210_00004.xml"))
+        Fattura.Descendants("CessionarioCommittente").Descendants("IdFiscaleIVA").Single.ReplaceWith(<CodiceFiscale>RSSMRA80A01H501U</CodiceFiscale>)
+        Dim Seconda As New XElement(Fattura.Descendants("FatturaElettronicaBody").Single)
+        Seconda.Descendants("DatiGeneraliDocumento").Elements("Numero").Single.Value = "32"
+        Fattura.Root.Add(Seconda)
+        Dim Doppia As String = Path.Combine(Path.GetTempPath(), "IT09876543210_000A3.xml")
+        Fattura.Save(Doppia)
+        Dim Ricevuta As String = Path.Combine(Path.GetTempPath(), "IT09876543210_000A4.xml")
+        File.WriteAllText(Ricevuta, "")
+        File.WriteAllText(Path.Combine(Ricezione, "IT09876543210_000A4.xml"), "")
+        Try
+            Using F As Frm_Principale = Apri(False)
+                Rispondi(Sub(D) ScegliFile(D, """" & Ricevuta & """ """ & Doppia & """"))
+                F.CmdImportaXML.PerformClick()
+                Assert.True(File.Exists(Ricevuta))
+                Assert.Equal("32", Ambiente.Valore("SELECT numero FROM FAT_ARCARR WHERE ditta = 1 AND nomefilexlm = 'IT09876543210_000A3.xml' AND numero <> '3'"))
+                F.Close()
+            End Using
+        Finally
+            ConnDB.EseguiQuerySenzaRisultato("DELETE FROM FAT_ARCARR WHERE nomefilexlm = 'IT09876543210_000A3.xml'")
+            For Each Nome As String In Directory.GetFiles(Ricezione, "IT09876543210_000A*", SearchOption.AllDirectories).Concat({Ricevuta})
+                File.Delete(Nome)
+            Next
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub MostraUnaFatturaInviataConIlLogDiSpedizione()
         Using F As Frm_Principale = Apri(True)
             Clicca(F.GridFE1, 3, Riga(F.GridFE1, 2))
