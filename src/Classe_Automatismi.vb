@@ -241,7 +241,8 @@ Public Class Classe_Automatismi
                     Dim UpdQuery2, UpdQuery3, UpdQuery5 As String
                     Dim UpdQuery4 As String
                     Dim Prog As Long
-                    If Val(FatturaEL.Item("creatoXlm")) > 0 And Val(FatturaEL.Item("inviatoXlm").Trim) = 0 AndAlso FatturaEL.Item("nomefilexlm").Trim <> "" Then ' Caso in cui la Fattura già Validata e rifiutata dall'A.d.E. e bisogna Rigenerare il file XML
+                    Dim NumeroDalNome As Boolean = Val(FatturaEL.Item("creatoXlm")) > 0 And Val(FatturaEL.Item("inviatoXlm").Trim) = 0 AndAlso FatturaEL.Item("nomefilexlm").Trim <> ""
+                    If NumeroDalNome Then ' Caso in cui la Fattura già Validata e rifiutata dall'A.d.E. e bisogna Rigenerare il file XML
                         Prog = FatturaXML.Base36Decode(FatturaEL.Item("nomefilexlm").Trim.Split("_")(1).Replace(".xml", ""))
                         Progressivo = Prog
                     End If
@@ -260,7 +261,7 @@ Public Class Classe_Automatismi
                     UpdQuery5 = "percheesitoerr = '', " ' Se il file è creato correttamente, azzero il rifiuto che a causa dell'errore è bloccante
                     UpdQuery = ""
                     If esito = "File XML creato da inviare" Then
-                        If Not (Val(FatturaEL.Item("creatoXlm")) > 0 And Val(FatturaEL.Item("inviatoXlm").Trim) = 0 AndAlso FatturaEL.Item("nomefilexlm").Trim <> "") Then
+                        If Not NumeroDalNome Then
                             If Convert.ToBoolean(LeggiParametro(16)) Then
                                 SalvaParametro(15, (Convert.ToInt64(LeggiParametro(15)) + 1).ToString)
                             ElseIf Not SalvaProgressivoWindistri(Progressivo) Then

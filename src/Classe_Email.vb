@@ -345,7 +345,6 @@ Public Class Classe_Email
                             Dim EndUniqueID As New UniqueId(4294967294)
                             Dim QueryBox As SearchQuery = SearchQuery.All
                             Dim UniqueIdRange As New UniqueIdRange(StartUniqueID, EndUniqueID)
-                            Dim FormatoData As CultureInfo = CultureInfo.InvariantCulture
                             If Filter.Count > 0 Then RaiseEvent NewLOG(Me, New LogEventArgs("Controllo delle email precedenti filtrando " & If(Filter.Count = 1, "la data del " & Filter(0).ToShortDateString, "il periodo " & Filter(0).ToShortDateString & " - " & Filter(1).ToShortDateString)))
                             If Filter.Count = 1 Then QueryBox = SearchQuery.All.And(SearchQuery.SentOn(CDate(Filter(0))))
                             If Filter.Count = 2 Then

@@ -74,7 +74,8 @@ Partial Public Class Frm_Principale
                     ' Se lo stato dell'esito è 3 cioè la validazione precedente era entrata in errore (ad esempio a causa della mancata connessione o di 
                     ' sevizi esosi) e si vuole rigenerare automaticamente il file, devo anche ricavare l'effettiva progressività del file in quanto è stata
                     ' aumentata ma senza salvare l'ultimo valore nella tabella per il motivo sopra indicato.
-                    If Riga.Cells("BtnEsito").Tag = 3 AndAlso R("nomefilexlm").Trim <> "" Then
+                    Dim NumeroDalNome As Boolean = Riga.Cells("BtnEsito").Tag = 3 AndAlso R("nomefilexlm").Trim <> ""
+                    If NumeroDalNome Then
                         ' When the file is being regenerated, it reuses the number already in its
                         ' name. For example, "XX_1Z.xml" becomes "1Z", which decodes to 1*36+35 =
                         ' 71. A stored name with no underscore throws here, and the outer Catch
@@ -103,7 +104,7 @@ Partial Public Class Frm_Principale
                     If Msg = "File XML creato da inviare" Then
                         ' Only a tag 3 with a stored name reuses its decoded number. Every other
                         ' document took the loaded one, so the counter advances.
-                        If Not (Riga.Cells("BtnEsito").Tag = 3 AndAlso R("nomefilexlm").Trim <> "") Then
+                        If Not NumeroDalNome Then
                             If Convert.ToBoolean(LeggiParametro(16, False)) Then
                                 ' This branch stores the saved value plus one, while the other
                                 ' branch stores AppoProgressivo itself.
